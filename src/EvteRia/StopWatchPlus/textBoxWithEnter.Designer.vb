@@ -1,0 +1,28 @@
+Namespace StopWatchPlus.EvteRia.StopWatchPlus
+Partial Class textBoxWithEnter
+    Inherits System.Windows.Forms.TextBox
+
+    'Form overrides dispose to clean up the component list.
+    Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            If Not (components Is Nothing) Then
+                components.Dispose()
+            End If
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+    Friend WithEvents PageSetupDialog1 As System.Windows.Forms.PageSetupDialog
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.PageSetupDialog1 = New System.Windows.Forms.PageSetupDialog()
+        Me.Size = New System.Drawing.Size(123, 20)
+    End Sub
+
+End Class
+End Namespace
