@@ -10,5 +10,6 @@ Public Interface IdsStringConvertible
 	Function compareTo(ByVal item As Object) As Integer
 	Function create(ByVal value As String) As IdsStringConvertible
 	Function copy() As IdsStringConvertible
+	Function toStringDS() As String
 End Interface
 End Namespace

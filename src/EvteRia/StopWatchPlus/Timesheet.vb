@@ -119,8 +119,10 @@ Public Class Timesheet
         dsFileUtil.loadAuthorization()
         dsFileUtil.loadPrefs()
         dsFileUtil.loadTable()
-        initDataGrid()
+        ' Set before initDataGrid: adding a column raises CellEnter, whose refresh reaches
+        ' timesheetWindow, which would otherwise build a second window.
         _timesheetWindow = Me
+        initDataGrid()
         dsStopWatchApp.sharedApp.canExit = True
 
     End Sub
@@ -133,6 +135,8 @@ Public Class Timesheet
                 MsgBox("Please note: to authorize StopWatch Plus, you will need to login as an administrator.  Please click OK to run in demo mode.")
             Else
                 authWindow.ShowDialog(Me)
+                ' Mono leaves the owner disabled when a dialog ends by hiding itself, as Demo does.
+                Me.Enabled = True
             End If
         End If
     End Sub

@@ -107,7 +107,7 @@ Public Class dsDate
 	''' Always month/day/year without zero padding, so March 4 2020 gives "3/4/2020". This matches
 	''' the US parse used by parseInto, whatever the user's culture.
 	''' </summary>
-	Public Overrides Function ToString() As String
+	Public Overrides Function ToString() As String Implements IdsStringConvertible.toStringDS
 		Dim month As String = _date.Month.ToString()
 		Dim day As String = _date.Day.ToString()
 		Dim year As String = _date.Year.ToString()

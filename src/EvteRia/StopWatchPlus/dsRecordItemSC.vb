@@ -99,7 +99,7 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
             End If
             val = replacementStringForString(string.Copy(data))
         End Sub
-        Public Overrides Function ToString() As String
+        Public Overrides Function ToString() As String Implements IdsStringConvertible.toStringDS
             Dim s As String
             s = String.Copy(val)
             Return s

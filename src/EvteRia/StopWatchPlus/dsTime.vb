@@ -135,7 +135,7 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
         ''' Pads each part to at least two digits. Larger hours print as they are, so 125 hours
         ''' gives "125:00:00", which parseInto reads back.
         ''' </summary>
-        Public Overrides Function ToString() As String
+        Public Overrides Function ToString() As String Implements IdsStringConvertible.toStringDS
 
             Dim tH As String = hours.ToString()
             Dim tM As String = minutes.ToString()

@@ -278,8 +278,8 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
 
 			Dim index As Integer = (startIndex + toIndex) \ 2
 
-			Dim indexItem As dsRecordItem = CType(list(index), dsRecord).getItem(sortBy)
-			Dim newN As dsRecordItem = newItem.getItem(sortBy)
+			Dim indexItem As IdsStringConvertible = CType(list(index), dsRecord).getItem(sortBy)
+			Dim newN As IdsStringConvertible = newItem.getItem(sortBy)
 			Dim indexArrangement As Integer = indexItem.compareTo(newN)
 
 			If indexArrangement > 0 Then
