@@ -569,6 +569,11 @@ Public Class Timesheet
 
     Private dirtyRelativeToSort As Boolean = False
 
+    Private Sub data_grid_cell_begin_edit(ByVal sender As System.Object, ByVal e As DataGridViewCellCancelEventArgs) Handles TimeSheetDataGrid.CellBeginEdit
+        ' Mono starts a cell edit on Ctrl shortcuts such as Ctrl+Z, which belong to the menu.
+        e.Cancel = (Control.ModifierKeys And Keys.Control) = Keys.Control
+    End Sub
+
     Private Sub data_grid_cell_value_changed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles TimeSheetDataGrid.CellValueChanged
         Dim rowIndex As Integer = e.RowIndex
         Dim colIndex As Integer = e.ColumnIndex
@@ -594,7 +599,9 @@ Public Class Timesheet
     Private Sub data_grid_endEditing(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TimeSheetDataGrid.CellEndEdit
         ' i don't understand why this gets setup but it makes the code work
         If Not TimeSheetDataGrid.Focused Then
-            resortIfDirtyRelativeToSort()
+            ' Deferred: under Mono the edit ends inside the grid's own move of its current cell,
+            ' which a resort in between breaks.
+            BeginInvoke(New MethodInvoker(AddressOf resortIfDirtyRelativeToSort))
         End If
     End Sub
 
