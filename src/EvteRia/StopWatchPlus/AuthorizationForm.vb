@@ -55,7 +55,9 @@ Public Class AuthorizationForm
     End Sub
 
     Private Sub ExitButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitButton.Click
-        Application.Exit()
+        ' End rather than Application.Exit: under Mono that disposes the Time Sheet in the middle
+        ' of its Load, which shows this window, and the start then fails.
+        End
     End Sub
 
     Private Sub AuthorizeButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AuthorizeButton.Click
@@ -83,7 +85,7 @@ Public Class AuthorizationForm
         If (dsStopWatchApp.isAuthorized()) Then
             Exit Sub
         End If
-        Application.Exit()
+        End
     End Sub
 End Class
 End Namespace

@@ -707,9 +707,11 @@ Public Class Timesheet
 #End Region
 
 #Region "Window interactions"
-    Private Sub Window_Closed(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+    Private Sub Window_Closed(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles MyBase.FormClosing
         ' Closing while the timer window is visible only hides this form and brings the timer
         ' forward. Otherwise the whole application exits.
+        ' Application.Exit closes every window as it is (Mono raises Closing for it too).
+        If e.CloseReason = CloseReason.ApplicationExitCall Then Return
         If dsTimerWindow.stopwatchWindow.Visible Then
             Me.Hide()
             e.Cancel = True

@@ -748,7 +748,9 @@ Public Class dsTimerWindow
     ''' Closing only hides this window and cancels the close while the time sheet is visible.
     ''' Otherwise the whole application exits.
     ''' </summary>
-    Private Sub Window_Closed(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
+    Private Sub Window_Closed(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
+        ' Application.Exit closes every window as it is (Mono raises Closing for it too).
+        If e.CloseReason = CloseReason.ApplicationExitCall Then Return
         If Timesheet.timesheetWindow.Visible Then
             stopwatchWindow.Hide()
             e.Cancel = True
