@@ -150,8 +150,9 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
 				With timerUI
 					.setJobNumberEdit(CType(rec.jobNumber, dsRecordItemSC).ToString())
 					.setEmployeeEdit(CType(rec.employee, dsRecordItemSC).ToString())
-					.setDescriptionEdit(CType(rec.description, dsRecordItemSC).ToString())
 					.setFeeCodeEdit(CType(rec.feeCode, dsRecordItemSC).ToString())
+					' Last: each change of the description box copies all four boxes to the timer.
+					.setDescriptionEdit(CType(rec.description, dsRecordItemSC).ToString())
 				End With
 			End If
 		End Sub

@@ -99,9 +99,11 @@ Public Class dsTimerWindow
 
         ' Unlike Ctrl+F1/F2 above, the Ctrl+Shift shortcuts only act while this window or the
         ' timer drawer is the active form.
-        If Form.ActiveForm IsNot Nothing And _ui IsNot Nothing Then
+        ' Read once: under X the window manager may change the active window between two reads.
+        Dim activeForm As Form = Form.ActiveForm
+        If activeForm IsNot Nothing And _ui IsNot Nothing Then
 
-            If Form.ActiveForm.Equals(Me) Or Form.ActiveForm.Equals(dsTimerDrawer.timerDrawer) Then
+            If activeForm.Equals(Me) Or activeForm.Equals(dsTimerDrawer.timerDrawer) Then
                 If m.Msg = WM_KEYUP And _
                     keyCode = Keys.Left And _
                     ctrlPressed And shiftPressed And Not altPressed _
@@ -385,6 +387,12 @@ Public Class dsTimerWindow
 
 #Region "Public Methods"
     Friend Sub refreshDataBindings()
+        ' Mono keeps a cleared binding writing to its old timer, so it is made read-only first.
+        For Each cntrl As Control In jobDetailsArray
+            For Each oldBinding As Binding In cntrl.DataBindings
+                oldBinding.DataSourceUpdateMode = DataSourceUpdateMode.Never
+            Next
+        Next
         empEdit.DataBindings.Clear()
         feeEdit.DataBindings.Clear()
         jobEdit.DataBindings.Clear()
