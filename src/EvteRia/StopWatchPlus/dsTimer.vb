@@ -129,7 +129,8 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
             End Get
         End Property
         Public Function copyOfRecord() As dsRecord
-            Return _record.clone()
+            ' Read through record, so the copy carries today's date and the time run so far.
+            Return record.clone()
         End Function
 
         Public ReadOnly Property running() As Boolean

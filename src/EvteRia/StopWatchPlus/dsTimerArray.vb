@@ -180,6 +180,7 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
 			Next pos
 			detailMode = xml.getBooleanChildValue("globalDetailMode", True)
 			_windowFrame = xml.getChildValue("windowFrame", "")
+			If Not _windowFrame.Equals("") Then setFrameFromString(_windowFrame)
 			_frontmostTimerNumber = xml.getIntegerChildValue("frontMostTimerNumber", 1)
 			' Out-of-range values fall back to timer 1; for example 5 with three timers loaded
 			' becomes 1.
@@ -201,7 +202,7 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
 				out.addChild(timerFromIndex(pos).toXML())
 			next pos
 			out.addBooleanChild("globalDetailMode", _detailMode)
-			out.addChild("globalFrameString", _windowFrame)
+			out.addChild("windowFrame", _windowFrame)
 			out.addIntegerChild("frontMostTimerNumber", _frontmostTimerNumber)
 			out.addBooleanChild("drawerOpen", _drawerOpen)
 			out.addBooleanChild("timerOpen", _timerOpen)
