@@ -105,7 +105,8 @@ Public Class BillCodeManager
 
         ' Then remove the items marked for removal
         Dim currentItem As ListViewItem
-        For Each currentItem In lv.Items
+        ' Walks a copy: under Mono, removing from the list being walked skips the next row.
+        For Each currentItem In New ArrayList(lv.Items)
             If itemsToRemove.Contains(currentItem) Then
                 lv.Items.Remove(currentItem)
             Else
@@ -164,7 +165,9 @@ Public Class BillCodeManager
     ''' Cancels the close and hides the window instead, so the shared instance survives and can be
     ''' shown again.
     ''' </summary>
-    Private Sub Window_Closed(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+    Private Sub Window_Closed(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles MyBase.FormClosing
+        ' Application.Exit closes every window as it is (Mono raises Closing for it too).
+        If e.CloseReason = CloseReason.ApplicationExitCall Then Return
         Me.Hide()
         e.Cancel = True
 

@@ -38,9 +38,10 @@ Public Class BillCodeAdder
         For Each codeStr In codesTextBox.Lines
             dsKnownRecordItems.KnownItems().getCodeForColumnAndString(fieldName, codeStr)
         Next
-        ' Hiding ends the ShowDialog call without disposing the form, so the shared instance can
-        ' be shown again.
-        Me.Visible = False
+        ' Setting the result ends the ShowDialog call without disposing the form, so the shared
+        ' instance can be shown again; under Mono, hiding it instead leaves the other windows
+        ' disabled.
+        Me.DialogResult = DialogResult.OK
     End Sub
 
 End Class

@@ -704,7 +704,8 @@ Public Class dsTimerWindow
 
         'Remove any items that are no longer part of the timer array
         Dim item As ListViewItem
-        For Each item In timerList.Items
+        ' Walks a copy: under Mono, removing from the list being walked skips the next row.
+        For Each item In New ArrayList(timerList.Items)
             If indicesOfObjectsToRemove.Contains(item) Then
                 'remove that item from the list completely
                 timerList.Items.Remove(item)
