@@ -19,13 +19,13 @@ Public Class AuthorizationForm
         Dim introMessage As String = "Please do not edit this message.  Please click the send button to send."
         Dim IDString As String = "<machineID>" & dsMachineID.machineID() & "</machineID>"
         Dim envData As String = "<envData>" & dsMachineID.envData() & "</envData>"
-        Dim nameString As String = "<username>" & prefs.registeredUserName & "<username>"
+        Dim nameString As String = "<username>" & prefs.registeredUserName & "</username>"
         Dim orgString As String = "<organization>" & prefs.organization & "</organization>"
 
         Dim body As String = introMessage & vbCrLf & vbCrLf & nameString & vbCrLf & orgString & vbCrLf & IDString & vbCrLf & envData & vbCrLf
         Dim mailTo As String = "mailto:" & recipient & "?subject=" & dsFileUtil.urlEncode(subject) & "&body=" & dsFileUtil.urlEncode(body)
         Try
-            System.Diagnostics.Process.Start(mailTo)
+            dsFileUtil.openURL(mailTo)
         Catch ex As Exception
         End Try
     End Sub

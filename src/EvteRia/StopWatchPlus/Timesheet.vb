@@ -155,7 +155,7 @@ Public Class Timesheet
 
         Try
             ' A failure to open the URL is ignored.
-            System.Diagnostics.Process.Start(piStr)
+            dsFileUtil.openURL(piStr)
         Catch exc As System.Exception
         End Try
 
@@ -744,7 +744,7 @@ Public Class Timesheet
         Dim startString As String
         startString = "http://www.vendor.example/support/sp_questions.html"
         Try
-            System.Diagnostics.Process.Start(startString)
+            dsFileUtil.openURL(startString)
         Catch exc As System.Exception
             'nothing, really 
         End Try

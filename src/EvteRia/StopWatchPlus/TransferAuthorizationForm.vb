@@ -79,7 +79,7 @@ Public Class TransferAuthorizationForm
 
         Dim mailString As String = "mailto:" + toAddress + "?subject=" + dsFileUtil.urlEncode(subjectLine) + "&body=" + dsFileUtil.urlEncode(message)
         Try
-            Process.Start(mailString)
+            dsFileUtil.openURL(mailString)
         Catch ex As Exception
             'eat it.
         End Try

@@ -438,6 +438,18 @@ Public Class dsFileUtil
         Return icon
     End Function
 
+    ''' <summary>
+    ''' Opens a web or mail URL in the browser or mail program. Mono 6.8 never hands a URL on to
+    ''' xdg-open itself, so under Mono xdg-open is run directly.
+    ''' </summary>
+    Public Shared Sub openURL(ByVal url As String)
+        If Type.GetType("Mono.Runtime") Is Nothing Then
+            System.Diagnostics.Process.Start(url)
+        Else
+            System.Diagnostics.Process.Start("xdg-open", """" & url & """")
+        End If
+    End Sub
+
     ' performs Url encoding.  should use System.Web.HttpUtility, but for some reason won't compile.
     Public Shared Function urlEncode(ByVal urlToEncode As String) As String
         ' Create Hash table containing invalid URL characters 

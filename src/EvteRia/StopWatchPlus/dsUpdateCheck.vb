@@ -57,7 +57,7 @@ Public Class dsUpdateCheck
             If newBuildNumber > currentBuildNumber Then
                 If MsgBox("There is a new version of StopWatch Plus (" & newVersionNumber & ") available.  Would you like to download it now?", MsgBoxStyle.YesNo, "Update Found") = MsgBoxResult.Yes Then
                     'download using default brower
-                    System.Diagnostics.Process.Start(downloadURL)
+                    dsFileUtil.openURL(downloadURL)
                 End If
             Else
                 'up to date
