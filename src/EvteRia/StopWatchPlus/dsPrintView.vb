@@ -9,9 +9,13 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
         Public Sub New(ByVal strings(,) As String, ByVal pageSize As SizeF, ByVal fnt As Font, ByVal grfx As Graphics, ByVal entryCount As Integer, ByVal duration As String, Optional ByVal portraitMode As Boolean = True)
 
             Me.grfx = grfx
-            Dim hdc As IntPtr = grfx.GetHdc
-            Dim hardBounds As RectangleF = dsDotNetPrintUtility.hardBounds(hdc)
-            grfx.ReleaseHdc(hdc)
+            ' Mono has no gdi32 to ask for the hard margins: there the whole page is printable.
+            Dim hardBounds As New RectangleF(New PointF(0, 0), pageSize)
+            If Type.GetType("Mono.Runtime") Is Nothing Then
+                Dim hdc As IntPtr = grfx.GetHdc
+                hardBounds = dsDotNetPrintUtility.hardBounds(hdc)
+                grfx.ReleaseHdc(hdc)
+            End If
 
             If Not portraitMode Then
                 Dim realBounds As New RectangleF()

@@ -53,6 +53,8 @@ Public Class dsTSUIdotNet
       selector.PrinterName = printDoc.PrinterSettings.PrinterName
       If selector.ShowDialog() = DialogResult.OK Then
          printDoc.PrinterSettings.PrinterName = selector.PrinterName
+         ' Mono's preview leaves its own controller on the document, which then draws nothing.
+         printDoc.PrintController = New StandardPrintController()
 
          ' The page handler counts from 1 and resets to 1 after the last page.
          pageNumber = 1
@@ -226,6 +228,15 @@ Public Class dsTSUIdotNet
       ' The size comes from this instance's own page settings, not from the event's page.
       size1.Width = CType(myPageSettings.Bounds.Width, Single)
       size1.Height = CType(myPageSettings.Bounds.Height, Single)
+      ' Mono draws text on a printer in points whatever the page unit, and takes the font's size
+      ' in hundredths of an inch for points, so there the page is laid out in points with a font
+      ' scaled to match.
+      Dim pageFont As Font = fnt
+      If Type.GetType("Mono.Runtime") IsNot Nothing And Not printDoc.PrintController.IsPreview Then
+         grfx.PageUnit = GraphicsUnit.Point
+         size1 = New SizeF(size1.Width * 0.72F, size1.Height * 0.72F)
+         pageFont = New Font(fnt.FontFamily, fnt.SizeInPoints * 0.72F, fnt.Style)
+      End If
 
       ' Find out if we printing landscape or portrate
       If myPageSettings.Landscape Then
@@ -238,7 +249,7 @@ Public Class dsTSUIdotNet
       If printView Is Nothing Then
          ' The view is built on the first page and reused for the rest of the job. Each page
          ' brings a new Graphics, so only that is swapped.
-         printView = New dsPrintView(stringArray, size1, fnt, grfx, entryCount, durationString, inPortraitMode)
+         printView = New dsPrintView(stringArray, size1, pageFont, grfx, entryCount, durationString, inPortraitMode)
       Else
          printView.grfx = grfx
       End If
