@@ -3,13 +3,12 @@
 Public Class StartTests
     <Fact>
     Public Sub StartsUnlicensedWithTheDemoTimeSheetAndTimers()
-        Dim window As Timesheet = Timesheet.timesheetWindow
+        Dim window As Timesheet = Demo.start()
 
         Assert.False(dsStopWatchApp.isAuthorized())
         Assert.Equal(4, dsTimeSheet.sharedTimeSheet.size())
-        Assert.Equal("4", window.entryCountToDisplay())
-        dsTimerWindow.stopwatchWindow.Show()
-        Assert.Equal(2, dsTimerArray.TimerArray.length())
-        Assert.Equal("ACME drafting", dsTimerArray.TimerArray.frontMostTimer.title)
+        Assert.Equal("07:30:00", window.totalTimeSelected().ToString())
+        Assert.Equal("ACME drafting", dsTimerArray.TimerArray.timerFromIndex(1).title)
+        Assert.Equal("Zenith calls", dsTimerArray.TimerArray.timerFromIndex(2).title)
     End Sub
 End Class
