@@ -63,6 +63,7 @@ Public Class AuthorizationTests
     <Fact>
     Public Sub URLEncodingReplacesEveryReservedCharacter()
         Assert.Equal("a%20b%26c%2Fd%3F%3D%0D%0Ae", dsFileUtil.urlEncode("a b&c/d?=" & vbCrLf & "e"))
+        Assert.Equal("100%25%20Verde%2BKim", dsFileUtil.urlEncode("100% Verde+Kim"))
         Assert.Equal("a%3Bb%3Bc", dsFileUtil.findAndReplace("a;b;c", ";", "%3B"))
         Assert.Equal("abc", dsFileUtil.findAndReplace("abc", ";", "%3B"))
     End Sub

@@ -483,14 +483,15 @@ Public Class dsFileUtil
         invalidCharacters.Add(")", "%29")
         invalidCharacters.Add("'", "%27")
         invalidCharacters.Add(",", "%2C")
+        invalidCharacters.Add("+", "%2B")
 
-        ' Encode URL-invalid characters to make URL valid 
+        ' Encode URL-invalid characters to make URL valid; "%" first, since the others add it
+        urlToEncode = findAndReplace(urlToEncode, "%", "%25")
         Dim enumerator As IEnumerator = invalidCharacters.Keys.GetEnumerator()
         Dim findString As String
         Dim replaceString As String
         ' The order of the Hashtable keys does not matter: no replacement text contains any key,
-        ' so nothing is encoded twice. "%" itself is not encoded, and CR or LF are replaced only
-        ' as the pair CR LF.
+        ' so nothing is encoded twice. CR or LF are replaced only as the pair CR LF.
         While enumerator.MoveNext()
             findString = CStr(enumerator.Current)
             replaceString = CStr(invalidCharacters.Item(findString))

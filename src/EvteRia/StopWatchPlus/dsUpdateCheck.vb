@@ -48,6 +48,7 @@ Public Class dsUpdateCheck
                         End If
                 End Select
             End While
+            textReader.Close()
             Dim newVersionNumber As String = dict("versionString")
             ' A missing or non-numeric buildNumber throws here and is reported by the Catch.
             Dim newBuildNumber As Integer = XmlConvert.ToInt32(dict("buildNumber"))
