@@ -15,6 +15,7 @@ Public Class StopwatchTests
         swui.startStop(Nothing)
         t.startTime = dsDateTimeConversion.currentTimeMillis() - 5000
         Assert.Equal(Color.Green, dsTimerWindow.stopwatchWindow.timerList.Items(1).ForeColor)
+        Assert.True(dsTimerWindow.stopwatchWindow.timeRefresher.Enabled)
         swui.startStop(Nothing)
         swui.startStop(Nothing)
         t.startTime = dsDateTimeConversion.currentTimeMillis() - 3000
@@ -23,8 +24,26 @@ Public Class StopwatchTests
         Assert.False(t.running)
         Assert.Equal(8, t.timeRunningInSeconds)
         Assert.Equal(Color.Black, dsTimerWindow.stopwatchWindow.timerList.Items(1).ForeColor)
+        Assert.False(dsTimerWindow.stopwatchWindow.timeRefresher.Enabled)
         swui.clear(Nothing)
         Assert.Equal(0, t.timeRunningInSeconds)
+        Assert.Equal("00:00", dsTimerWindow.stopwatchWindow.timerList.Items(1).SubItems(1).Text)
+    End Sub
+
+    <Fact>
+    Public Sub TheMenuItemStartsAndStopsAndCtrlShiftSpaceIsLeftToTheWindow()
+        Dim swui As dsTimerUI = ui()
+        Dim window As dsTimerWindow = dsTimerWindow.stopwatchWindow
+        Dim browser As dsTimerBrowser = CType(swui.browser, dsTimerBrowser)
+
+        window.startStopTimerMenuItem.PerformClick()
+        Assert.True(swui.timer.running)
+        Assert.True(window.timeRefresher.Enabled)
+        browser.keyDown(Nothing, New KeyEventArgs(Keys.Space Or Keys.Control Or Keys.Shift))
+        Assert.True(swui.timer.running)
+        window.startStopTimerMenuItem.PerformClick()
+        Assert.False(swui.timer.running)
+        swui.timer.timeRunning = 1500000
     End Sub
 
     <Fact>

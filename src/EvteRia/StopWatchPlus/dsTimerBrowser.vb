@@ -80,7 +80,7 @@ Public Class dsTimerBrowser
       If (e.KeyCode = Keys.Delete) Then
          e.Handled = True
          _tui.deleteRequested()
-      ElseIf (e.KeyCode = Keys.Space) Then
+      ElseIf (e.KeyData = Keys.Space) Then
             _tui.startStop(Nothing)
             e.Handled = True
       Else
@@ -101,6 +101,7 @@ Public Class dsTimerBrowser
          _tui.selectTimerController(Me.selectedRow)
       End If
       _listView.Refresh()
+      _listView.Focus()
    End Sub
 
    Public Sub itemEdited(sender As Object, e As LabelEditEventArgs) Handles _listView.AfterLabelEdit

@@ -129,6 +129,7 @@ Implements IdsTimerUI
    Public Sub startStop(ByVal sender As Object)
       tc.startStop()
       dsTimerWindow.stopwatchWindow.refreshTimerList()
+      dsTimerWindow.stopwatchWindow.timerSelectionHasChanged()
    End Sub
 
    Public Sub add(ByVal sender As Object)
@@ -140,6 +141,7 @@ Implements IdsTimerUI
    Public Sub clear(ByVal sender As Object)
       syncValues()
       tc.clear()
+      dsTimerWindow.stopwatchWindow.refreshTimerList()
    End Sub
 
    Public Sub deleteAdding(ByVal sender As Object)
@@ -175,7 +177,7 @@ Implements IdsTimerUI
       Next
       ' deleteRequested deletes after adding on Yes and without adding on No. Any other result
       ' deletes nothing.
-      shouldAddSelectedTimersBeforeDeleting = saveMultiTimersDialog.display(msg)
+      shouldAddSelectedTimersBeforeDeleting = saveMultiTimersDialog.display(msg, dsTimerDrawer.timerDrawer)
    End Function
 
    Public Sub setJobNumberEdit(ByVal jobNumber As String) Implements IdsTimerUI.setJobNumberEdit

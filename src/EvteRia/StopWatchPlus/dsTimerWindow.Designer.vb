@@ -237,7 +237,7 @@ Partial Class dsTimerWindow
         Me.feeCodeLabel.Font = New System.Drawing.Font("Microsoft Sans Serif", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Pixel, CType(0, Byte))
         Me.feeCodeLabel.Location = New System.Drawing.Point(11, 200)
         Me.feeCodeLabel.Name = "feeCodeLabel"
-        Me.feeCodeLabel.Size = New System.Drawing.Size(71, 14)
+        Me.feeCodeLabel.Size = New System.Drawing.Size(71, 16)
         Me.feeCodeLabel.TabIndex = 22
         Me.feeCodeLabel.Text = "Fee Code:"
         Me.feeCodeLabel.TextAlign = System.Drawing.ContentAlignment.TopRight
@@ -287,9 +287,9 @@ Partial Class dsTimerWindow
         Me.descriptionLabel.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.descriptionLabel.BackColor = System.Drawing.Color.Transparent
         Me.descriptionLabel.Font = New System.Drawing.Font("Microsoft Sans Serif", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Pixel, CType(0, Byte))
-        Me.descriptionLabel.Location = New System.Drawing.Point(11, 260)
+        Me.descriptionLabel.Location = New System.Drawing.Point(5, 260)
         Me.descriptionLabel.Name = "descriptionLabel"
-        Me.descriptionLabel.Size = New System.Drawing.Size(71, 17)
+        Me.descriptionLabel.Size = New System.Drawing.Size(77, 17)
         Me.descriptionLabel.TabIndex = 19
         Me.descriptionLabel.Text = "Description:"
         Me.descriptionLabel.TextAlign = System.Drawing.ContentAlignment.TopRight

@@ -617,6 +617,7 @@ Public Class dsTimerWindow
         For Each cntrl In jobDetailsArray
             cntrl.Visible = False
         Next
+        If Me.ContainsFocus Then Me.Focus()
 
 
         If Not _ui Is Nothing Then
@@ -821,7 +822,7 @@ Public Class dsTimerWindow
     End Sub
 
     Private Sub startStop_Click(ByVal sender As Object, ByVal e As System.EventArgs) _
-    Handles playPauseButton.Click
+    Handles playPauseButton.Click, startStopTimerMenuItem.Click
         _ui.startStop(Me)
 
 
