@@ -20,17 +20,19 @@ Public Class TimeSheetTests
         window.feeBox.Text = "ZZ"
         window.jobBox.Text = "ACME"
         window.descBox.Text = "Site visit"
+        window.dateBox.Text = "12/9/2026"
 
         window.addEntry()
 
         Dim ts As dsTimeSheet = dsTimeSheet.sharedTimeSheet
         Assert.Equal(5, ts.size())
-        Assert.Equal(dsDate.today().ToString() & vbTab & "01:15:00" & vbTab & "AB" & vbTab & "ACME" & vbTab & "ZZ" & vbTab & "Site visit", ts(4).ToString())
+        Assert.Equal("12/9/2026" & vbTab & "01:15:00" & vbTab & "AB" & vbTab & "ACME" & vbTab & "ZZ" & vbTab & "Site visit", ts(4).ToString())
         Assert.Equal(New Integer() {4}, dsTSUIdotNet.sharedTSUI.selectedRows)
         Assert.Equal("00:00:00", window.durationBox.Text)
         Assert.True(dsKnownRecordItems.KnownItems.feeCodeStrings.Contains("ZZ"))
         Assert.Contains("ZZ", dsTimerWindow.stopwatchWindow.feeEdit.Items.Cast(Of String)())
         Assert.Equal("Add", ts.undoPresentationName().Trim())
+        dsRecord.defaultRecord.putItem("date", dsDate.today().ToString())
     End Sub
 
     <Fact>
@@ -63,8 +65,8 @@ Public Class TimeSheetTests
     End Sub
 
     <Fact>
-    Public Sub DeletingRowsIsOneEditThatUndoRestores()
-        Demo.start()
+    Public Sub DeletingRowsIsOneEditThatUndoRestoresAndRedoRepeats()
+        Dim window As Timesheet = Demo.start()
         Dim ts As dsTimeSheet = dsTimeSheet.sharedTimeSheet
 
         ts.deleteRows(New Integer() {1, 2})
@@ -74,21 +76,28 @@ Public Class TimeSheetTests
         Assert.Equal(4, ts.size())
         Assert.Equal("Drafting the site plan", Demo.descriptions()(1))
         Assert.False(ts.canUndo())
+        window.RedoMenuItem.PerformClick()
+        Assert.Equal("2", window.entryCountDisplay.Text)
     End Sub
 
     <Fact>
     Public Sub SortingReordersMarksTheHeaderAndMenuAndUndoes()
         Dim window As Timesheet = Demo.start()
+        window.setCurrentRow(1)
+        window.selectRows(New Integer() {1})
 
-        dsTSUIdotNet.sharedTSUI.setSortBy("duration")
+        window.sortByDurationMenuItem.PerformClick()
 
+        Assert.True(window.deleteEntryButton.Enabled)
         Assert.Equal("Phone call about the schedule", Demo.descriptions()(0))
         Assert.Equal("Duration *", window.TimeSheetDataGrid.Columns("duration").HeaderText)
         Assert.True(window.sortByDurationMenuItem.Checked)
         Assert.Equal("Sort by duration", dsTimeSheet.sharedTimeSheet.undoPresentationName().Trim())
-        dsTimeSheet.sharedTimeSheet.undo()
+        window.UndoMenuItem.PerformClick()
         Assert.Equal("Kick-off meeting with the client", Demo.descriptions()(0))
         Assert.Equal("date", dsTimeSheet.sharedTimeSheet.sortBy)
+        window.RedoMenuItem.PerformClick()
+        Assert.Equal("Duration *", window.TimeSheetDataGrid.Columns("duration").HeaderText)
     End Sub
 
     <Fact>

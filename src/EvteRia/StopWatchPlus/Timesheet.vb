@@ -531,6 +531,8 @@ Public Class Timesheet
             TimeSheetDataGrid.Refresh()
         End If
         RefreshUndoMenus()
+        refreshSortByMenu()
+        RefreshTimeSheet()
     End Sub
 
     Private Sub datasource_did_change(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -620,7 +622,22 @@ Public Class Timesheet
             End If
             dsTSUIdotNet.sharedTSUI.setSortBy(fieldName)
         End If
+        ' Under Mono a bound grid selects only the row it moves to before Ctrl toggles it, so the
+        ' selection from before the press is put back with the clicked row toggled.
+        If (Control.ModifierKeys And Keys.Control) = Keys.Control And tsIndex.RowIndex >= 0 Then
+            If rowsSelectedBeforeClick.Contains(tsIndex.RowIndex) Then
+                rowsSelectedBeforeClick.Remove(tsIndex.RowIndex)
+            Else
+                rowsSelectedBeforeClick.Add(tsIndex.RowIndex)
+            End If
+            selectRows(arrayListOfIntegersToArrayOfIntegers(rowsSelectedBeforeClick))
+        End If
         RefreshTimeSheet()
+    End Sub
+
+    Private rowsSelectedBeforeClick As New System.Collections.ArrayList
+    Private Sub data_grid_mouse_down(ByVal sender As System.Object, ByVal e As MouseEventArgs) Handles TimeSheetDataGrid.MouseDown
+        rowsSelectedBeforeClick = rowsSelected()
     End Sub
 
     Private Sub resortIfDirtyRelativeToSort()
@@ -979,6 +996,8 @@ Public Class Timesheet
                 durationBox.Text)
         rec.putItem("job number", _
                 jobBox.Text)
+        rec.putItem("date", _
+                dateBox.Text)
     End Sub
 
 #End Region
@@ -1021,7 +1040,7 @@ Public Class Timesheet
         Dim columnName As String
         columnName = CType(sortMenuItemToColumnNameHash.Item(sender), String)
         dsTSUIdotNet.sharedTSUI.setSortBy(columnName)
-
+        RefreshTimeSheet()
     End Sub
 
 #End Region
