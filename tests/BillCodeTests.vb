@@ -46,6 +46,7 @@ Public Class BillCodeTests
 
         Assert.DoesNotContain("BETA", texts(lv))
         Assert.DoesNotContain("BETA", dsKnownRecordItems.KnownItems.jobNumberStrings.Cast(Of String)())
+        Assert.DoesNotContain("BETA", dsTimerWindow.stopwatchWindow.jobEdit.Items.Cast(Of String)())
         Assert.Equal(1, bcm.selectedRow(lv))
         Assert.Equal(texts(lv), dsKnownRecordItems.KnownItems.jobNumberStrings.Cast(Of String)().ToArray())
     End Sub
@@ -60,6 +61,10 @@ Public Class BillCodeTests
         Dim ts As dsTimeSheet = dsTimeSheet.sharedTimeSheet
         Assert.Equal("ACME2", ts.getCell(0, "job number").toStringDS)
         Assert.Equal("ACME2", ts.getCell(1, "job number").toStringDS)
+        Assert.Contains("ACME2", dsTimerWindow.stopwatchWindow.jobEdit.Items.Cast(Of String)())
+        Assert.DoesNotContain("ACME", dsTimerWindow.stopwatchWindow.jobEdit.Items.Cast(Of String)())
+        Assert.Contains("<code>ACME2</code>", dsKnownRecordItems.KnownItems.toXML().ToString())
+        Assert.DoesNotContain("<code>ACME</code>", dsKnownRecordItems.KnownItems.toXML().ToString())
         bcm.itemEdited(bcm.jobNumberListView, New LabelEditEventArgs(index, "ACME"))
     End Sub
 
@@ -74,6 +79,7 @@ Public Class BillCodeTests
         Assert.Empty(bcm.feeCodeListView.Items)
         Assert.Empty(bcm.employeeListView.Items)
         Assert.Empty(bcm.jobNumberListView.Items)
+        Assert.Empty(dsTimerWindow.stopwatchWindow.feeEdit.Items)
 
         known.initWithXML(exported)
         Assert.Equal(fees, texts(bcm.feeCodeListView))

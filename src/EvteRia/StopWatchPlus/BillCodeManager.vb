@@ -299,12 +299,9 @@ Public Class BillCodeManager
         If e.Label <> Nothing Then
             Dim newLabel As String = e.Label
             Dim [module] As String = CType(listViewToStrings.Item(sender), String)
-            ' e.Item is a row index used directly as the store index.
-            Dim recordItemObject As dsRecordItemSC = CType(dsKnownRecordItems.KnownItems.getItem([module], e.Item), _
-                dsRecordItemSC)
-            ' Changes the shared record item in place, so every timesheet entry that uses it shows
-            ' the new code.
-            recordItemObject.parseInto(newLabel)
+            ' e.Item is a row index used directly as the store index. The shared record item is
+            ' changed in place, so every timesheet entry that uses it shows the new code.
+            dsKnownRecordItems.KnownItems.replaceItem([module], e.Item, newLabel)
 
             ' We want to hard refresh the timesheet data grid, so lets force that here
             Timesheet.timesheetWindow.hardRefreshTimeSheetDataGrid()

@@ -64,7 +64,6 @@ Partial Class BillCodeAdder
         Me.ControlBox = False
         Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.AddCodesButton, Me.instructionsTextBox, Me.codesTextBox})
         Me.MaximizeBox = False
-        Me.MaximumSize = New System.Drawing.Size(300, 224)
         Me.MinimizeBox = False
         Me.MinimumSize = New System.Drawing.Size(300, 224)
         Me.Name = "BillCodeAdder"

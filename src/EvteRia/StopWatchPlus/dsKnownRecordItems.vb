@@ -49,9 +49,9 @@ Public Class dsKnownRecordItems
 		employees.Clear()
 		feeCodes.Clear()
 		jobNumbers.Clear()
-		employeeStrings_.Clear()
-		jobNumberStrings_.Clear()
-		feeCodeStrings_.Clear()
+		employeeStrings_ = Me.getEmployeeStrings
+		jobNumberStrings_ = Me.getJobNumberStrings
+		feeCodeStrings_ = Me.getFeeCodeStrings
 		' Every set's subscribers are told, even sets that were already empty.
 		notifySubscribersOfListChange(empSubscriberHash)
 		notifySubscribersOfListChange(jobSubscriberHash)
@@ -80,15 +80,15 @@ Public Class dsKnownRecordItems
 			list.RemoveAt(index)
 
 			If columnName.Equals("job number") Then
-				' Removing at the same index works only because the string list is built in the
-				' sorted list's order.
-				jobNumberStrings_.RemoveAt(index)
+				' A new string list, as an addition gives, so the boxes bound to the old one
+				' take it.
+				jobNumberStrings_ = Me.getJobNumberStrings
 				notifySubscribersOfListChange(jobSubscriberHash)
 			ElseIf columnName.Equals("fee code") Then
-				feeCodeStrings_.RemoveAt(index)
+				feeCodeStrings_ = Me.getFeeCodeStrings
 				notifySubscribersOfListChange(feeSubscriberHash)
 			ElseIf columnName.Equals("employee") Then
-				employeeStrings_.RemoveAt(index)
+				employeeStrings_ = Me.getEmployeeStrings
 				notifySubscribersOfListChange(empSubscriberHash)
 			End If
 
@@ -368,11 +368,21 @@ Public Class dsKnownRecordItems
         ' The removed object is parsed again in place and reused. If its new key is already
         ' present it is dropped.
         removedItem.parseInto(replacement)
-        ' The item is added straight to the sorted list. The string list and subscribers are not
-        ' touched here.
+        ' The item is added straight to the sorted list, and the string list and subscribers
+        ' follow as they do for an addition.
         Dim list As SortedList = kri.Item(columnName)
         If list.ContainsKey(removedItem.toStringDS) = False Then
             list.Add(removedItem.toStringDS, removedItem)
+        End If
+        If columnName.Equals("job number") Then
+            jobNumberStrings_ = Me.getJobNumberStrings
+            notifySubscribersOfListChange(jobSubscriberHash)
+        ElseIf columnName.Equals("fee code") Then
+            feeCodeStrings_ = Me.getFeeCodeStrings
+            notifySubscribersOfListChange(feeSubscriberHash)
+        ElseIf columnName.Equals("employee") Then
+            employeeStrings_ = Me.getEmployeeStrings
+            notifySubscribersOfListChange(empSubscriberHash)
         End If
     End Sub
 
