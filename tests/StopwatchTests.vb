@@ -137,6 +137,12 @@ Public Class StopwatchTests
         Assert.Equal(2, dsTimerWindow.stopwatchWindow.timerList.Items.Count)
         Assert.Equal("00:00:04", dsTimeSheet.sharedTimeSheet.getCell(4, "duration").toStringDS)
         Assert.Equal("Zenith calls", swui.timer.title)
+        dsStopWatchApp.sharedApp.newTimer()
+        dsStopWatchApp.sharedApp.newTimer()
+        browser.selectRow(2)
+        Assert.True(browser.deleteSelectedRows(False))
+        Assert.Equal(New Integer() {2}, browser.selectedRows)
+        browser.deleteSelectedRows(False)
     End Sub
 
     <Fact>

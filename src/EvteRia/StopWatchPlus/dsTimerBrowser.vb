@@ -52,6 +52,7 @@ Public Class dsTimerBrowser
             array.removeTimerController(indices.Item(i) + 1)
             deselectRow(indices.Item(i))
          Next
+         refresh()
          ' Example: rows 2, 3 and 4 deleted gives 4 - 3 + 1 = 2, the row that now sits where the
          ' first deleted row was.
          Dim newSel As Integer = lowestSelection - count + 1
@@ -61,7 +62,6 @@ Public Class dsTimerBrowser
             ' Out of range, the last remaining row is selected instead.
             Me.selectRow(array.length() - 1)
          End If
-         refresh()
          ' Called directly so the current timer follows the new selection after the list is
          ' rebuilt.
          selectionDidChange(Nothing, Nothing)
