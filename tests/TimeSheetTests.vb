@@ -32,6 +32,14 @@ Public Class TimeSheetTests
         Assert.True(dsKnownRecordItems.KnownItems.feeCodeStrings.Contains("ZZ"))
         Assert.Contains("ZZ", dsTimerWindow.stopwatchWindow.feeEdit.Items.Cast(Of String)())
         Assert.Equal("Add", ts.undoPresentationName().Trim())
+
+        window.dateBox.Text = "11/30/2026"
+        window.addEntry()
+        Assert.Equal(New Integer() {0}, dsTSUIdotNet.sharedTSUI.selectedRows)
+        window.dateBox.Text = "12/4/2026"
+        window.addEntry()
+        Assert.Equal("12/9/2026", ts(6).getItem("date").toStringDS)
+        Assert.Equal(New Integer() {5}, dsTSUIdotNet.sharedTSUI.selectedRows)
         dsRecord.defaultRecord.putItem("date", dsDate.today().ToString())
     End Sub
 

@@ -943,23 +943,20 @@ Public Class Timesheet
     End Sub
 
     Public Sub addEntry(ByVal rec As dsRecord)
-        Dim insertPos As Integer = dsTimeSheet.sharedTimeSheet.insertPosition(rec)
-        ' insertPos is read before the insert. When it equals the current last index it is moved
-        ' one further: with 5 rows, a returned 4 becomes 5, the index a sixth row takes.
-        If insertPos = dsTimeSheet.sharedTimeSheet.size() - 1 Then
-            insertPos += 1
-        End If
-        Dim selectionCommand As New dsSelectionChangeCommand( _
-                                            dsTimeSheetUICF.TimeSheetUI(), insertPos)
+        ' The selection from before the insert is kept for undo; the new one is the row the
+        ' record took.
+        Dim oldSelection() As Integer = dsTimeSheetUICF.TimeSheetUI().selectedRows
         dsTimeSheet.sharedTimeSheet.insert(rec)
         Dim index As Integer = dsTimeSheet.sharedTimeSheet.indexOf(rec)
+        Dim selectionCommand As New dsSelectionChangeCommand( _
+                                            dsTimeSheetUICF.TimeSheetUI(), New Integer() {index}, oldSelection)
 
         ' The cast requires insert to leave an insertCommand as the edit to be undone.
         Dim edit As insertCommand = CType(dsTimeSheet.sharedTimeSheet.undoManager.editToBeUndone, insertCommand)
         edit.tiedAction = selectionCommand
         edit.tiedActionTiming = 3
         selectionCommand.invoke()
-        dsTimeSheetUICF.TimeSheetUI.scrollToRow(insertPos)
+        dsTimeSheetUICF.TimeSheetUI.scrollToRow(index)
         ' The first row added to an empty sheet is followed by a rebind of the data source through
         ' hardRefreshTimeSheetDataGrid.
         If TimeSheetDataGrid.RowCount = 1 Then
