@@ -116,6 +116,8 @@ Public Class BillCodeManager
                 If Not currentItem.Text.Equals(stringsConvertibleObject.toStringDS) Then
                     currentItem.Text = stringsConvertibleObject.toStringDS
                 End If
+                ' The sub-item from the last update is replaced, not added to.
+                If currentItem.SubItems.Count > 1 Then currentItem.SubItems.RemoveAt(1)
                 currentItem.SubItems.Insert(1, _
                     New ListViewItem.ListViewSubItem(currentItem, stringsConvertibleObject.toStringDS()))
             End If

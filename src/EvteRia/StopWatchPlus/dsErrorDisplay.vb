@@ -16,7 +16,7 @@ Public Class dsErrorDisplay
     ''' </summary>
     Public Shared Function messageForException(ByVal preamble As String, ByVal e As Exception) As String
 
-        Return preamble + " " + e.Message() + "\n stack trace: " + e.StackTrace()
+        Return preamble + " " + e.Message() + vbNewLine + " stack trace: " + e.StackTrace()
 
     End Function
 
@@ -27,11 +27,12 @@ Public Class dsErrorDisplay
     End Sub
 
     Public Sub displayError(ByVal errorMessage As String, ByVal e As Exception)
-        ' Without an exception nothing is written. Output goes only to the console, so the user
-        ' sees nothing.
-        If e Is Nothing Then Exit Sub
-
-        Console.WriteLine(messageForException("StopWatch error:", e))
+        ' Output goes only to the console, so the user sees nothing.
+        If e Is Nothing Then
+            Console.WriteLine("StopWatch error: " + errorMessage)
+        Else
+            Console.WriteLine(messageForException("StopWatch error: " + errorMessage, e))
+        End If
 
     End Sub
 

@@ -52,7 +52,8 @@ Public Class dsFileUtil
     ''' <summary>
     ''' Checks the whole tree: it returns False on the first read-only file, or on a Write
     ''' permission refused for any file or subdirectory at any depth. A missing directory throws
-    ''' from GetFiles rather than returning False.
+    ''' from GetFiles rather than returning False. Each Assert is reverted at once, as a stack frame
+    ''' holds only one.
     ''' </summary>
     Public Shared Function canDeleteDirectory(ByVal directoryPath As String) As Boolean
         ' Both listings are taken before any permission check.
@@ -61,6 +62,7 @@ Public Class dsFileUtil
         Try
             Dim perm As FileIOPermission = New FileIOPermission(FileIOPermissionAccess.Write, directoryPath)
             perm.Assert()
+            CodeAccessPermission.RevertAssert()
         Catch e As SecurityException
             Return False
         End Try
@@ -72,6 +74,7 @@ Public Class dsFileUtil
             Try
                 Dim perm As FileIOPermission = New FileIOPermission(FileIOPermissionAccess.Write, filePath)
                 perm.Assert()
+                CodeAccessPermission.RevertAssert()
             Catch e As SecurityException
                 Return False
             End Try
@@ -85,6 +88,7 @@ Public Class dsFileUtil
             Try
                 Dim perm As FileIOPermission = New FileIOPermission(FileIOPermissionAccess.Write, pathInDirectory)
                 perm.Assert()
+                CodeAccessPermission.RevertAssert()
             Catch e As SecurityException
                 Return False
             End Try
@@ -139,6 +143,7 @@ Public Class dsFileUtil
             Try
                 Dim fileStream As New StreamReader(filePath)
                 Dim contentsOfFile As String = fileStream.ReadToEnd()
+                fileStream.Close()
                 dsTimeSheet.sharedTimeSheet().insertRecordsFromStringWithoutUndoRegistration(contentsOfFile)
                 Return True
             Catch e As IOException
@@ -354,6 +359,7 @@ Public Class dsFileUtil
     Public Shared Sub moveFileOverwriting(ByVal originalLocation As String, ByVal newLocation As String)
         ' Does nothing when the source file does not exist.
         If IO.File.Exists(originalLocation) Then
+            If IO.File.Exists(newLocation) Then IO.File.Delete(newLocation)
             IO.File.Move(originalLocation, newLocation)
         End If
     End Sub
@@ -407,7 +413,9 @@ Public Class dsFileUtil
         ' Resources are looked up as "StopWatchPlus." followed by the file name, for example
         ' "StopWatchPlus.demo-timers.txt".
         Dim inStream As New IO.StreamReader(assembly.GetManifestResourceStream(AssemblyName + "." + resourceName))
-        Return inStream.ReadToEnd()
+        Dim contents As String = inStream.ReadToEnd()
+        inStream.Close()
+        Return contents
     End Function
 
     Public Shared Function imageFromResourceName(ByVal name As String) As Bitmap

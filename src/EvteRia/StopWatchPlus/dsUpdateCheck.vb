@@ -11,10 +11,11 @@ Public Class dsUpdateCheck
     Public Shared Sub checkForUpdates()
         'isn't hardcoding ugly?
         MsgBox("StopWatch Plus will check for updates.  This may take a moment.")
+        Dim textReader As XmlTextReader = Nothing
         Try
-            Dim xmlURL As String = "http://www.vendor.example/updates/swpwin.xml"
-            Dim downloadURL As String = "http://www.vendor.example/downloads/StopWatchPlusWindows.zip"
-            Dim textReader As New XmlTextReader(xmlURL)
+            Dim xmlURL As String = "https://www.vendor.example/updates/swpwin.xml"
+            Dim downloadURL As String = "https://www.vendor.example/downloads/StopWatchPlusWindows.zip"
+            textReader = New XmlTextReader(xmlURL)
             textReader.DtdProcessing = DtdProcessing.Ignore
             ' stack holds the names of open elements so text is keyed by its innermost element;
             ' dict maps element name to that text.
@@ -65,6 +66,7 @@ Public Class dsUpdateCheck
                 MsgBox("This version of StopWatch Plus (StopWatch Plus 1.0.9 - build " & currentBuildNumber & " ) is up to date.")
             End If
         Catch ex As System.Exception
+            If textReader IsNot Nothing Then textReader.Close()
             MsgBox("Encountered an error while checking for updates.  The error was: " & ex.Message)
         End Try
     End Sub

@@ -19,6 +19,11 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
 			End Get
 			Set(ByVal Value As ArrayList)
 				childrenArray = Value
+				' The name index is rebuilt for the new children, the last of a name winning.
+				childByName.Clear()
+				For Each ent As dsXMLEntity In Value
+					childByName.Item(ent.name.ToUpper()) = ent
+				Next
 			End Set
 		End Property
 

@@ -38,9 +38,18 @@ Public Class dsXMLParser
                 lastIndex = nextTagIndex + nextTagName.Length + 2
                 Dim ent As dsXMLEntity = New dsXMLEntity(nextTagName)
 
-                ' The closing tag is matched case-insensitively, taking the first one after the
-                ' opening tag.
-                Dim child As Integer = str.ToUpper.IndexOf("</" & nextTagName.ToUpper & ">", lastIndex)
+                ' The closing tag is matched case-insensitively, skipping one closing tag for each
+                ' element of the same name opened inside.
+                Dim upper As String = str.ToUpper
+                Dim child As Integer = upper.IndexOf("</" & nextTagName.ToUpper & ">", lastIndex)
+                Dim inner As Integer = upper.IndexOf("<" & nextTagName.ToUpper & ">", lastIndex)
+                While inner <> -1 And inner < child
+                    child = upper.IndexOf("</" & nextTagName.ToUpper & ">", child + 1)
+                    inner = upper.IndexOf("<" & nextTagName.ToUpper & ">", inner + 1)
+                End While
+                ' A tag with no closing tag of its own name (a declaration, a comment, a
+                ' self-closing element, a tag with attributes) is skipped.
+                If child = -1 Then Continue While
                 ' Length of "</name>": "</ab>" is 2 + 3 = 5 characters.
                 Dim lnext As Integer = nextTagName.Length + 3
                 Dim nextIndex As Integer = child + lnext
