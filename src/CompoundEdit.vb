@@ -45,7 +45,7 @@ Public Class CompoundEdit
 
 
     ''' <summary>
-    ''' Kills the child edits newest first.
+    ''' Kills the child edits newest first, then itself.
     ''' </summary>
     Public Overrides Sub die()
         Dim i As Integer
@@ -53,6 +53,7 @@ Public Class CompoundEdit
             Dim e As UndoableEdit = CType(edits(i), UndoableEdit)
             e.die()
         Next
+        MyBase.die()
 
     End Sub
 

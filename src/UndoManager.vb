@@ -134,8 +134,7 @@ Namespace StopWatchPlus
 					Return editToBeUndone().getUndoPresentationName()
 				End If
 			Else
-				' Once editing has ended the undo name is always empty.
-				Return ""
+				Return MyBase.getUndoPresentationName()
 			End If
 		End Function
 

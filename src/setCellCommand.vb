@@ -27,7 +27,7 @@ Namespace StopWatchPlus
 			Me.columnName = columnName
 			Me.newValue = value
 
-			If ts.sortBy Is columnName Then
+			If ts.sortBy = columnName Then
 				orderIsSignificant = True
 				oldOrdering = ts.listOrdering
 			End If

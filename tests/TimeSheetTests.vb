@@ -10,6 +10,17 @@ Public Class TimeSheetTests
         window.selectRows(New Integer() {1})
         Assert.Equal("07:30:00", window.totalTimeSelected().ToString())
         Assert.Equal("4", window.entryCountToDisplay())
+
+        Dim copy(3) As Object
+        dsTableDataSource.sharedDataSource.CopyTo(copy, 0)
+        Assert.Equal("Drafting the site plan", CType(copy(1), dsRecordStringAdapter).description)
+        Dim ts As dsTimeSheet = dsTimeSheet.sharedTimeSheet
+        Dim shown As ArrayList = ts.listOrdering
+        Dim longer As New ArrayList(shown)
+        longer.Add(New dsRecord("12/9/2026", "0:10", "", "", "", "not in the grid yet"))
+        ts.listOrdering = longer
+        Assert.Equal(New Object() {1}, window.rowsSelected().ToArray())
+        ts.listOrdering = shown
     End Sub
 
     <Fact>
@@ -32,6 +43,9 @@ Public Class TimeSheetTests
         Assert.True(dsKnownRecordItems.KnownItems.feeCodeStrings.Contains("ZZ"))
         Assert.Contains("ZZ", dsTimerWindow.stopwatchWindow.feeEdit.Items.Cast(Of String)())
         Assert.Equal("Add", ts.undoPresentationName().Trim())
+        Dim processCmdKey As Reflection.MethodInfo = GetType(Form).GetMethod("ProcessCmdKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        processCmdKey.Invoke(window, New Object() {New Message(), Keys.Control Or Keys.A})
+        Assert.Equal(5, ts.size())
 
         window.dateBox.Text = "11/30/2026"
         window.addEntry()
@@ -69,6 +83,14 @@ Public Class TimeSheetTests
         CType(dsTableDataSource.sharedDataSource(0), dsRecordStringAdapter).dateValue = "12/9/2026"
         ts.resortBecauseSortByColumnEdited()
 
+        Assert.Equal("Kick-off meeting with the client", Demo.descriptions()(3))
+
+        ts.setSortByWithoutUndoRegistration(New dsXMLParser().parse("<sortBy>date</sortBy>").value)
+        ts.undo()
+        Assert.Equal("Kick-off meeting with the client", Demo.descriptions()(0))
+        ts.setCell(0, "date", "12/9/2026")
+        ts.undo()
+        ts.redo()
         Assert.Equal("Kick-off meeting with the client", Demo.descriptions()(3))
     End Sub
 
@@ -150,6 +172,9 @@ Public Class TimeSheetTests
             Function() dsTimeSheet.sharedTimeSheet.insertRecordsFromStringWithoutUndoRegistration(good & vbCrLf & "bad line" & vbCrLf))
         Assert.Equal("2", e.lineNumberString)
         Demo.start()
+        dsTimeSheet.sharedTimeSheet.insertRecordsFromStringWithoutUndoRegistration(good & vbLf & good & vbLf)
+        Assert.Equal(6, dsTimeSheet.sharedTimeSheet.size())
+        Demo.start()
     End Sub
 
     <Fact>
@@ -159,10 +184,12 @@ Public Class TimeSheetTests
         Dim sameDay As New dsRecord("12/2/2026", "0:10", "", "", "", "same day")
 
         Assert.Equal(2, ts.insertWithoutUndoRegistration(sameDay))
+        Assert.Equal(0, ts.insertPosition(New dsRecord("1/1/2020", "0:10", "", "", "", "x")))
+        Assert.Equal(5, ts.insertPosition(New dsRecord("12/31/2026", "0:10", "", "", "", "x")))
 
         ts.setSortByWithoutUndoRegistration("off")
         Assert.Equal(5, ts.insertWithoutUndoRegistration(New dsRecord("1/1/2020", "0:10", "", "", "", "early")))
-        Assert.Equal(5, ts.insertPosition(New dsRecord("1/1/2020", "0:10", "", "", "", "x")))
+        Assert.Equal(6, ts.insertPosition(New dsRecord("1/1/2020", "0:10", "", "", "", "x")))
         Demo.start()
     End Sub
 
@@ -186,6 +213,11 @@ Public Class TimeSheetTests
         Assert.False(um.canUndo())
         Assert.Equal(3, ts.size())
         um.Limit = 0
+
+        Dim ended As New CompoundEdit()
+        ended.endEdit()
+        ended.die()
+        Assert.False(ended.canUndo())
     End Sub
 
     <Fact>
@@ -198,6 +230,10 @@ Public Class TimeSheetTests
 
         Assert.Equal("a <b> & c", parsed.getChildValue("description"))
         Assert.Equal("PH", parsed.getChildValue("FEE CODE"))
+
+        Dim nested As dsXMLEntity = New dsXMLParser().parse("<?xml version=""1.0""?><!-- saved --><a><a>x</a><b>y</b></a>")
+        Assert.Equal("x", nested.getChild("a").value)
+        Assert.Equal("y", nested.getChildValue("b"))
     End Sub
 
     <Fact>

@@ -271,7 +271,7 @@ Partial Class Timesheet
         '
         Me.MenuItem19.Enabled = False
         Me.MenuItem19.Index = 6
-        Me.MenuItem19.Text = ""
+        Me.MenuItem19.Text = "-"
         '
         'SelectAllMenuItem
         '
@@ -289,7 +289,7 @@ Partial Class Timesheet
         'AddRecord
         '
         Me.AddRecord.Index = 0
-        Me.AddRecord.Shortcut = System.Windows.Forms.Shortcut.CtrlA
+        Me.AddRecord.Shortcut = System.Windows.Forms.Shortcut.None
         Me.AddRecord.Text = "Add record"
         '
         'deleteRecordMenuItem

@@ -447,6 +447,8 @@ Public Class Timesheet
                 If Not thisMenu.MenuItems(thisSepIndex + count_range).Text.Equals(str) Then
                     thisMenu.MenuItems(thisSepIndex + count_range).Text = str
                 End If
+                ' A reused item already has the handler; it is removed first so it runs once.
+                RemoveHandler thisMenu.MenuItems(thisSepIndex + count_range).Click, AddressOf Me.timerMenuItemClicked
                 AddHandler thisMenu.MenuItems(thisSepIndex + count_range).Click, AddressOf Me.timerMenuItemClicked
             Else
                 thisMenu.MenuItems.Add(str)
@@ -468,6 +470,7 @@ Public Class Timesheet
                     If Not otherMenu.MenuItems(thatSepIndex + count_range).Text.Equals(str) Then
                         otherMenu.MenuItems(thatSepIndex + count_range).Text = str
                     End If
+                    RemoveHandler otherMenu.MenuItems(thatSepIndex + count_range).Click, AddressOf stopwatch.timerMenuItemClicked
                     AddHandler otherMenu.MenuItems(thatSepIndex + count_range).Click, AddressOf stopwatch.timerMenuItemClicked
                 Else
                     otherMenu.MenuItems.Add(str)
@@ -558,9 +561,9 @@ Public Class Timesheet
     Private oldCurrentCellValue As String = ""
     Private Sub data_grid_cell_enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TimeSheetDataGrid.CellEnter
         newCurrentRow = TimeSheetDataGrid.CurrentCell.RowIndex
-        ' The resort runs before handleCellChange autosaves, so the saved order follows the edited
-        ' value.
-        resortIfDirtyRelativeToSort()
+        ' Deferred: the resort sets CurrentCell, which the grid refuses inside its own CellEnter.
+        ' The sheet is sorted again when it is read, so the order saved here does not matter.
+        If dirtyRelativeToSort Then BeginInvoke(New MethodInvoker(AddressOf resortIfDirtyRelativeToSort))
         handleCellChange(False)
         Return
     End Sub
@@ -922,8 +925,8 @@ Public Class Timesheet
                 If TimeSheetDataGrid.SelectedRows.Contains(TimeSheetDataGrid.Rows(row)) Then
                     numRowsSelected.Add(row)
                 End If
-            Catch e As IndexOutOfRangeException
-                Console.WriteLine("rowsSelected: caught IndexOutOfRangeException")
+            Catch e As ArgumentOutOfRangeException
+                Console.WriteLine("rowsSelected: caught ArgumentOutOfRangeException")
             End Try
         Next
         rowsSelected = numRowsSelected

@@ -11,7 +11,7 @@ Public Class comboBoxWithEnter
 
         'Add any initialization after the InitializeComponent() call
 
-        SetStyle(ControlStyles.UserPaint Or ControlStyles.AllPaintingInWmPaint Or ControlStyles.DoubleBuffer, True)
+        SetStyle(ControlStyles.AllPaintingInWmPaint Or ControlStyles.DoubleBuffer, True)
 
     End Sub
 

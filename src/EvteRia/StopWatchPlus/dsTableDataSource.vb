@@ -60,7 +60,7 @@ Public Class dsTableDataSource
 
 #Region " ICollection "
    Public Sub CopyTo(ByVal array As System.Array, ByVal index As Integer) Implements System.Collections.ICollection.CopyTo
-      Dim base As Array = New dsRecord(table.size()) {}
+      Dim base As Array = New dsRecord(table.size() - 1) {}
       Dim l As New ArrayList
       table.CopyTo(base, 0)
       For Each record As dsRecord In base

@@ -184,7 +184,7 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
 				If newLineArray.Length > 1 Then
 					lineArray = newLineArray
 				Else
-					differentNewlineString = "\r"
+					differentNewlineString = vbLf
 					newLineArray = dsFileUtil.parseStringArray(records, differentNewlineString, True)
 					If newLineArray.Length > 1 Then
 						lineArray = newLineArray
@@ -260,9 +260,11 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
 			If size() = 0 Then
 				Return 0
 			ElseIf sortBy.Equals(SORTING_OFF) Then
-				Return size() - 1
+				Return size()
 			Else
-				Return insertPosition(0, size() - 1, newItem, sortedList)
+				' The window runs from before the first row to past the last, so either end can
+				' come back.
+				Return insertPosition(-1, size(), newItem, sortedList)
 			End If
 		End Function
 
