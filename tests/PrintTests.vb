@@ -54,6 +54,34 @@ Public Class PrintTests
     End Sub
 
     <Fact>
+    Public Sub PagesDrawnTogetherFollowEachOtherInsideTheMargins()
+        Dim strings(0, 5) As String
+        For row As Integer = 0 To 5
+            strings(0, row) = "Entry " & row & " with a description long enough to wrap"
+        Next
+        Using page As New Bitmap(500, 200), grfx As Graphics = Graphics.FromImage(page)
+            grfx.Clear(Color.White)
+            Dim table As New dsDrawStringArray(strings, New SizeF(300, 100), New Single() {0}, 20, 0, New Font("Helvetica", 6), 0, 20, 0, grfx)
+            table.prepareToDraw(grfx)
+            table.printAll(grfx)
+
+            Assert.Equal(280.0F, table.columnWidths(0))
+            Dim inked As Boolean = False
+            For y As Integer = 100 To 199
+                For x As Integer = 0 To 299
+                    inked = inked Or page.GetPixel(x, y).ToArgb() <> Color.White.ToArgb()
+                Next
+            Next
+            Assert.True(inked, "nothing drawn on the second page")
+
+            Dim header As New dsPageHeaderView(New RectangleF(0, 0, 300, 100), New Font("Helvetica", 6), grfx)
+            Dim width As Single = header.drawnSize().Width
+            header.setFrameOrigin(New PointF(10, 0))
+            Assert.Equal(width + 10, header.drawnSize().Width)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TheFooterCountsAndTotalsOnlyWhatIsPrinted()
         Dim window As Timesheet = Demo.start()
 

@@ -27,8 +27,8 @@ Public Class dsDrawString
     End Sub
 
     ''' <summary>
-    ''' A new bold or regular Font is built from fontToUse on each call. The offsets apply to a
-    ''' copy, so rect itself is unchanged.
+    ''' A new bold or regular Font is built from fontToUse on each call and disposed after. The
+    ''' offsets apply to a copy, so rect itself is unchanged.
     ''' </summary>
     Public Sub Draw(ByVal grfx As Graphics, Optional ByVal offsetX As Single = 0, Optional ByVal offsetY As Single = 0)
         Dim fnt As Font
@@ -45,6 +45,8 @@ Public Class dsDrawString
         offsetedRect.X += offsetX
         offsetedRect.Y += offsetY
         grfx.DrawString(stringToDraw, fnt, Brushes.Black, offsetedRect, strFmt)
+        fnt.Dispose()
+        strFmt.Dispose()
     End Sub
 
     ''' <summary>
@@ -67,6 +69,8 @@ Public Class dsDrawString
         End If
         Dim height As Single = dsDotNetPrintUtility.cellSizeForBounds(widthToFill, 0, stringToDraw, fnt, grfx)
         Dim smallWidth As Single = dsDotNetPrintUtility.cellSizeForBounds(0, height, stringToDraw, fnt, grfx)
+        fnt.Dispose()
+        strFmt.Dispose()
         Dim resultRect As RectangleF = rect
         resultRect.Width = smallWidth
         ' e.g. rect Y 100, height 50, text 20, spacing 2: Near gives Y 102, Far gives 100 + 50 -

@@ -64,20 +64,23 @@ Public Class dsDrawStringArray
         Dim colWidths(numColumns - 1) As Single
         _columnWidths = colWidths
     End Sub
+    ''' <summary>
+    ''' Draws every page on one surface, each a page height below the one before.
+    ''' </summary>
     Public Sub printAll(ByVal grfx As Graphics)
-        Dim topOfPage As Single = _topMargin
+        Dim topOfPage As Single = 0
         For pageNumber As Integer = 1 To _lastRowOnPage.Count
-            drawPage(pageNumber, grfx)
-            topOfPage += _bottomMargin + _topMargin
+            drawPage(pageNumber, grfx, topOfPage)
+            topOfPage += _pageSize.Height
         Next
 
     End Sub
 
     ''' <summary>
     ''' pageNumber starts at 1, and pages past numPages draw nothing. Entry n - 1 of _lastRowOnPage
-    ''' is the last row of page n.
+    ''' is the last row of page n. offsetY moves the page down the surface.
     ''' </summary>
-    Public Sub drawPage(ByVal pageNumber As Integer, ByVal grfx As Graphics)
+    Public Sub drawPage(ByVal pageNumber As Integer, ByVal grfx As Graphics, Optional ByVal offsetY As Single = 0)
         'check for input sanity
         If pageNumber <= numPages Then
             Dim row As Integer
@@ -96,7 +99,7 @@ Public Class dsDrawStringArray
 
             For row = firstRow To lastRow
                 For col = 0 To numColumns - 1
-                    _strings(col, row).Draw(grfx, 0, 0)
+                    _strings(col, row).Draw(grfx, 0, offsetY)
                 Next
             Next
         End If
@@ -121,8 +124,8 @@ Public Class dsDrawStringArray
                     maxWidth = Math.Max(maxWidth, measureWidth)
                 Next
                 _columnWidths(col) = maxWidth
-                ' e.g. a page width of 700 with fixed columns 100 and 150 and padding 5 leaves 700
-                ' - 260 = 440 for the wrapping column.
+                ' e.g. a page width of 700 and a left margin of 20 with fixed columns 100 and 150
+                ' and padding 5 leave 700 - 20 - 260 = 420 for the wrapping column.
                 widthSum += maxWidth + _cellPadding
                 For row = 0 To numRows - 1
                     _strings(col, row).Width = maxWidth
@@ -131,8 +134,9 @@ Public Class dsDrawStringArray
         Next
 
         If Not _wrappingColumnIndex = -1 Then
-            ' If the fixed columns use the whole page width, this is zero or negative.
-            _columnWidths(_wrappingColumnIndex) = _pageSize.Width - widthSum
+            ' Columns start at the left margin. If the fixed columns use the whole page width,
+            ' this is zero or negative.
+            _columnWidths(_wrappingColumnIndex) = _pageSize.Width - _leftMargin - widthSum
             For row = 0 To numRows - 1
                 _strings(_wrappingColumnIndex, row).Width = _columnWidths(_wrappingColumnIndex)
             Next

@@ -34,7 +34,9 @@ Public Class dsPageAreaView
         If Not grfx Is Nothing Then
             _grfx = grfx
         End If
-        _grfx.DrawRectangle(New Pen(Color.Black), dsDotNetPrintUtility.convertRect(rectToDraw))
+        Dim framePen As New Pen(Color.Black)
+        _grfx.DrawRectangle(framePen, dsDotNetPrintUtility.convertRect(rectToDraw))
+        framePen.Dispose()
     End Sub
     ''' <summary>
     ''' Keeps field's Y and height and replaces its X and width; the caller's rectangle is changed
@@ -54,6 +56,7 @@ Public Class dsPageAreaView
             fnt = New Font(_defaultFont, FontStyle.Regular)
         End If
         grfx.DrawString(str, fnt, Brushes.Black, rect, format)
+        fnt.Dispose()
     End Sub
 
     ''' <summary>

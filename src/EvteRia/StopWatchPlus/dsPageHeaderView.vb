@@ -121,6 +121,7 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
 
             Dim hrYCoord As Single = timestampRect.Bottom + hrDistanceFromTextFields
 
+            If _straightLine IsNot Nothing Then _straightLine.Dispose()
             _straightLine = New System.Drawing.Drawing2D.GraphicsPath()
             _straightLine.AddLine(New PointF(frame.Left, hrYCoord), New PointF(frame.Left + frame.Width, hrYCoord))
             _straightLine.CloseFigure()
@@ -130,7 +131,8 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
         Public Sub setFrameOrigin(ByVal origin As PointF)
             Dim flatOrigin As New PointF(Me.frame.Left, Me.frame.Top)
 
-            Me.frame = New RectangleF(origin.X, origin.Y, MyBase.frame.Width, MyBase.frame.Height)
+            ' Set on the base, since this class's setter would rebuild the rules before the move.
+            MyBase.frame = New RectangleF(origin.X, origin.Y, MyBase.frame.Width, MyBase.frame.Height)
 
             _straightLineTranslate(origin.X - flatOrigin.X, origin.Y - flatOrigin.Y)
         End Sub

@@ -63,6 +63,7 @@ Public Class dsTSUIdotNet
             Dim printPreview As PrintPreviewDialog = New PrintPreviewDialog()
             printPreview.Document = printDoc
             printPreview.ShowDialog()
+            printPreview.Dispose()
          Else
             ' print without confirmation
             printDoc.Print()
@@ -225,9 +226,9 @@ Public Class dsTSUIdotNet
       Dim grfx As Graphics = ppea.Graphics
       ' Get the size of the print area (which may vary with the page setup for printing.
       Dim size1 As New SizeF
-      ' The size comes from this instance's own page settings, not from the event's page.
-      size1.Width = CType(myPageSettings.Bounds.Width, Single)
-      size1.Height = CType(myPageSettings.Bounds.Height, Single)
+      ' The size comes from the page being printed, with the chosen printer's settings.
+      size1.Width = CType(ppea.PageSettings.Bounds.Width, Single)
+      size1.Height = CType(ppea.PageSettings.Bounds.Height, Single)
       ' Mono draws text on a printer in points whatever the page unit, and takes the font's size
       ' in hundredths of an inch for points, so there the page is laid out in points with a font
       ' scaled to match.
@@ -239,7 +240,7 @@ Public Class dsTSUIdotNet
       End If
 
       ' Find out if we printing landscape or portrate
-      If myPageSettings.Landscape Then
+      If ppea.PageSettings.Landscape Then
          inPortraitMode = False
       Else
          inPortraitMode = True
@@ -271,8 +272,8 @@ Public Class dsTSUIdotNet
    End Sub
 
    Private Sub OnQueryPageSettings(ByVal obj As Object, ByVal qpsea As QueryPageSettingsEventArgs)
-      ' Each page's orientation follows inPortraitMode, which the page handler sets from
-      ' myPageSettings.
+      ' Each page's orientation follows inPortraitMode, which the page handler sets from the
+      ' settings of the page before.
       If inPortraitMode Then
          qpsea.PageSettings.Landscape = False
       Else
