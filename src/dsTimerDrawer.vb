@@ -150,6 +150,8 @@ Public Class dsTimerDrawer
     Public Sub registerParentForm(ByVal parent As Windows.Forms.Form, Optional ByVal hidden As Boolean = False)
         _parentForm = parent
         _hidden = hidden
+        ' A drawer registered hidden is closed, so the first toggle opens it.
+        If hidden Then _state = NOT_OPEN
 
         refreshLocationRelativeToParent(True)
         ' An owned form stays in front of its owner, so the parent always covers the drawer where
@@ -211,7 +213,7 @@ Public Class dsTimerDrawer
         If (_xOffset <= 0) Then
             _xOffset = Me.Width - _edgeBuffer
         End If
-        Return _parentForm.Left + _parentForm.Width - Me.Width - _xOffset
+        Return _parentForm.Left - _xOffset
 
     End Function
 
@@ -320,7 +322,10 @@ Public Class dsTimerDrawer
 
         Dim count As Integer = 0
         Do While Me.Left <> endX
+            Dim before As Integer = Me.Left
             Me.Left = CInt(Left + (endX - Left) / predicted_frames)
+            ' A step that rounds to nothing moves one pixel, so the slide never stalls.
+            If Me.Left = before Then Me.Left = before + Math.Sign(endX - before)
             count += 1
             Dim loopTime As Long = dsDateTimeConversion.currentTimeMillis() - timestart
             If Not (timeMillis <= loopTime) And Not (loopTime = 0) Then
@@ -336,7 +341,8 @@ Public Class dsTimerDrawer
             End If
 
         Loop
-        _fpms = count / (dsDateTimeConversion.currentTimeMillis() - timestart)
+        ' A slide within one millisecond counts as one, so the rate stays finite.
+        _fpms = count / Math.Max(1, dsDateTimeConversion.currentTimeMillis() - timestart)
     End Sub
 
     Public Sub toggleDrawer()
@@ -351,9 +357,9 @@ Public Class dsTimerDrawer
     End Sub
 
     Private Function drawerHasSpaceToOpenOnRight() As Boolean
-        Dim screenWidth As Integer = SystemInformation.VirtualScreen.Width
-        ' For example, a parent at Left 1000 with Width 300 needs 1300 + 214 = 1514 px of screen
-        ' width.
+        Dim screenWidth As Integer = SystemInformation.VirtualScreen.Right
+        ' For example, a parent at Left 1000 with Width 300 needs the virtual screen to reach 1300 +
+        ' 214 = 1514 px.
         If _parentForm.Width + _parentForm.Left + _totalWidth - _edgeBuffer <= screenWidth Then
             Return True
         Else

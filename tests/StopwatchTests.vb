@@ -65,6 +65,33 @@ Public Class StopwatchTests
         Assert.False(stoppedCopy.running)
         Assert.Equal("7000", stopped.toXML().getChildValue("timeBasis"))
         Assert.Equal(7, stoppedCopy.timeRunningInSeconds)
+
+        Dim monthLong As New dsTimer(Nothing)
+        monthLong.initWithXML("<timer><started>false</started><timeBasis>2592000000</timeBasis></timer>")
+        Assert.Equal(2592000, monthLong.timeRunningInSeconds)
+    End Sub
+
+    <Fact>
+    Public Sub TheDrawerSlidesOutBesideTheWindowAndBack()
+        ui()
+        Dim window As dsTimerWindow = dsTimerWindow.stopwatchWindow
+        Dim drawer As EvteRia.StopWatchPlus.dsTimerDrawer = EvteRia.StopWatchPlus.dsTimerDrawer.timerDrawer
+        Dim left As Integer = window.Left
+        drawer.closeDrawer()
+        Assert.False(drawer.drawerOpen)
+
+        window.Left = SystemInformation.VirtualScreen.Right - window.Width - 10
+        Dim slide As Diagnostics.Stopwatch = Diagnostics.Stopwatch.StartNew()
+        drawer.toggleDrawer()
+
+        Assert.True(slide.ElapsedMilliseconds < 400, "the slide stalled")
+        Assert.Equal(EvteRia.StopWatchPlus.dsTimerDrawer.LEFT_OPEN, drawer.sideOpen)
+        Assert.Equal(window.Left - 214, drawer.Left)
+        drawer.toggleDrawer()
+        Assert.False(drawer.Visible)
+        window.Left = left
+        drawer.openDrawer()
+        Assert.Equal(EvteRia.StopWatchPlus.dsTimerDrawer.RIGHT_OPEN, drawer.sideOpen)
     End Sub
 
     <Fact>

@@ -238,17 +238,16 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
                 startTimer()
                 startTime = startedAt
             Else
-                ' When stopped, the basis holds accumulated milliseconds. CInt throws
-                ' OverflowException above Integer range, which is about 24.8 days.
-                r = CInt(startedAt)
-                timeRunning = CInt(r)
+                ' When stopped, the basis holds accumulated milliseconds, kept as a Long.
+                r = startedAt
+                timeRunning = r
             End If
             ' which timer
             Me.title = xml.getChildValue("title", "Timer")
             recordXML = xml.getChild("record")
             If (recordXML Is Nothing) Then
-                ' Uses the default record object itself, not a clone as the constructor does.
-                Me.record = dsRecord.defaultRecord
+                ' A clone of the default record, as the constructor uses.
+                Me.record = dsRecord.defaultRecord.clone
             Else
                 Me.record = New dsRecord(recordXML)
             End If

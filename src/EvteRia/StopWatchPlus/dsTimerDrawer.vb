@@ -216,8 +216,8 @@ Public Class dsTimerDrawer
             Me._xOffset = Me.Width - scalePixelCount(Me._edgeBuffer)
         End If
 
-        ' This mirrors leftOpenRight, with the offset going the other way.
-        Return _parentForm.Left + _parentForm.Width - Me.Width - _xOffset
+        ' This mirrors leftOpenRight: the offset is measured out from the parent's left edge.
+        Return _parentForm.Left - _xOffset
     End Function
 
     Private Function leftOpenRight() As Integer
@@ -350,7 +350,10 @@ Public Class dsTimerDrawer
             ' framesToDraw is not counted down, so each step covers a fixed fraction of the
             ' remaining gap and the slide slows as it nears the end. For example, 214 px left over
             ' 23 frames gives a step of about 9 px.
+            Dim before As Integer = Me.Left
             Me.Left = CInt(Me.Left + CDbl(endX - Me.Left) / CDbl(framesToDraw))
+            ' A step that rounds to nothing moves one pixel, so the slide never stalls.
+            If Me.Left = before Then Me.Left = before + Math.Sign(endX - before)
             framesDrawn += 1
 
             Dim timeElapsed As Long = dsDateTimeConversion.currentTimeMillis() - startTime
@@ -370,8 +373,8 @@ Public Class dsTimerDrawer
         End While
 
         ' The measured rate carries over to the next slide, where it sets that slide's first frame
-        ' count.
-        Me._fpms = CDbl(framesDrawn) / CDbl(dsDateTimeConversion.currentTimeMillis() - startTime)
+        ' count. A slide within one millisecond counts as one, so the rate stays finite.
+        Me._fpms = CDbl(framesDrawn) / CDbl(Math.Max(1, dsDateTimeConversion.currentTimeMillis() - startTime))
 
     End Sub
 
@@ -394,10 +397,10 @@ Public Class dsTimerDrawer
     End Sub
 
     Private Function drawerHasSpaceToOpenOnRight() As Boolean
-        Dim screenWidth As Integer = SystemInformation.VirtualScreen.Width ' This should, hopefully, be a little more adaptive to multiple monitors.
+        Dim screenWidth As Integer = SystemInformation.VirtualScreen.Right ' This should, hopefully, be a little more adaptive to multiple monitors.
 
         ' The drawer opens on the right only if the parent's right edge plus 214 fits within the
-        ' virtual screen width. For example, 1800 + 214 > 1920 sends it to the left.
+        ' virtual screen's right edge. For example, 1800 + 214 > 1920 sends it to the left.
         If _parentForm.Width + _parentForm.Left + Me.scalePixelCount(Me._totalWidth - Me._edgeBuffer) <= screenWidth Then
             Return True
         End If

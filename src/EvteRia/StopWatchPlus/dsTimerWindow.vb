@@ -172,10 +172,10 @@ Public Class dsTimerWindow
 
     Public Sub New()
         MyBase.New()
-        InitializeComponent()
         ' canExit stays False while the form is being built. It is set back to True only if
         ' InitializeComponent returns.
         dsStopWatchApp.sharedApp.canExit = False
+        InitializeComponent()
 
         ' With double buffering and all painting in WM_PAINT, the background image and overlaid
         ' controls draw without flicker.
@@ -505,12 +505,13 @@ Public Class dsTimerWindow
         ' Only the button that received the press reacts. It shows its down image while the
         ' pointer is over it and its normal image once the pointer is dragged off.
         If clickedButton Is buttonDown Then
+            ' As on press and release, the drawer button shows its state through Image.
             If hitTest(clickedButton) Then
                 Dim buttonDownGraphic As Bitmap = namesToDownImages(buttonsToNames(clickedButton))
-                clickedButton.BackgroundImage = buttonDownGraphic
+                If clickedButton Is drawerButton Then clickedButton.Image = buttonDownGraphic Else clickedButton.BackgroundImage = buttonDownGraphic
             Else
                 Dim buttonNormalGraphic As Bitmap = namesToImages(buttonsToNames(clickedButton))
-                clickedButton.BackgroundImage = buttonNormalGraphic
+                If clickedButton Is drawerButton Then clickedButton.Image = buttonNormalGraphic Else clickedButton.BackgroundImage = buttonNormalGraphic
             End If
         End If
     End Sub
@@ -864,7 +865,10 @@ Public Class dsTimerWindow
         If Not Me.Label1 Is Nothing Then
 
             'The default size for the font
+            Dim oldFont As Font = Me.Label1.Font
             Me.Label1.Font = New System.Drawing.Font(Me.Label1.Font.FontFamily.Name, 34)
+            ' The font replaced is the label's own, made here or in the designer.
+            oldFont.Dispose()
             Dim width As Single = stringWidthInTimeDisplay(str)
             'If the screen is not wide enough with a 34 pt font, calculate the
             'next smallest font size that will fit and recalculate
@@ -873,7 +877,9 @@ Public Class dsTimerWindow
                 ' Scales the point size by the ratio of label width to measured width and floors
                 ' it, so the string fits on one line. Example: a 208 px label with a string
                 ' measuring 260 px at 34 pt gives floor(208 * 34 / 260) = 27 pt.
+                oldFont = Me.Label1.Font
                 Me.Label1.Font = New System.Drawing.Font(Me.Label1.Font.FontFamily.Name, System.Math.Floor(Me.Label1.Width * Me.Label1.Font.SizeInPoints / width))
+                oldFont.Dispose()
                 width = stringWidthInTimeDisplay(str)
             End If
         End If
