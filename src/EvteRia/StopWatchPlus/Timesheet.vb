@@ -716,7 +716,7 @@ Public Class Timesheet
                 edit = CType(dgds.undoManager.editToBeUndone(), CompoundEdit)
                 firstSelect.invoke()
                 edit.tiedAction = firstSelect
-                edit.tiedActionTiming = 3
+                edit.tiedActionTiming = AbstractUndoableEditWithTiedAction.ALWAYS_SECOND
                 tsui.refresh()
                 dsFileUtil.autosave()
             End If
@@ -957,7 +957,7 @@ Public Class Timesheet
         ' The cast requires insert to leave an insertCommand as the edit to be undone.
         Dim edit As insertCommand = CType(dsTimeSheet.sharedTimeSheet.undoManager.editToBeUndone, insertCommand)
         edit.tiedAction = selectionCommand
-        edit.tiedActionTiming = 3
+        edit.tiedActionTiming = AbstractUndoableEditWithTiedAction.ALWAYS_SECOND
         selectionCommand.invoke()
         dsTimeSheetUICF.TimeSheetUI.scrollToRow(index)
         ' The first row added to an empty sheet is followed by a rebind of the data source through

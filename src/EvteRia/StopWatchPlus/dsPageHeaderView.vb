@@ -55,9 +55,9 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
             Dim otherCenterRect As New RectangleF((frame.Left + gutter) + (frame.Width / 2) - (centerWidth / 2), top, centerWidth, lineHeight)
             Dim otherRightRect As New RectangleF(frame.Right - gutter - rightWidth, top, rightWidth, lineHeight)
 
-            otherTextStrings(0) = New dsDrawString(otherLeftRect, Me.defaultFont, True, StringAlignment.Near, StringAlignment.Far, 0)
-            otherTextStrings(1) = New dsDrawString(otherCenterRect, Me.defaultFont, True, StringAlignment.Center, StringAlignment.Far, 0)
-            otherTextStrings(2) = New dsDrawString(otherRightRect, Me.defaultFont, True, StringAlignment.Far, StringAlignment.Far, 0.0F)
+            otherTextStrings(TITLE_INDEX) = New dsDrawString(otherLeftRect, Me.defaultFont, True, StringAlignment.Near, StringAlignment.Far, 0)
+            otherTextStrings(TIMESTAMP_INDEX) = New dsDrawString(otherCenterRect, Me.defaultFont, True, StringAlignment.Center, StringAlignment.Far, 0)
+            otherTextStrings(PAGE_NUMBER_INDEX) = New dsDrawString(otherRightRect, Me.defaultFont, True, StringAlignment.Far, StringAlignment.Far, 0.0F)
 
             _straightLineInit()
 
@@ -183,9 +183,9 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
 
                 Dim xValue As Single = currRect.X
                 Select Case index
-                    Case 1
+                    Case TIMESTAMP_INDEX
                         xValue -= (currWidth - currRect.Width) / 2
-                    Case 2
+                    Case PAGE_NUMBER_INDEX
                         xValue = currRect.Right - currWidth
                 End Select
 

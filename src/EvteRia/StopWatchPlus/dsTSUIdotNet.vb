@@ -215,7 +215,7 @@ Public Class dsTSUIdotNet
       ' sort order.
       Dim sort As sortCommand = CType(dsTimeSheet.sharedTimeSheet().undoManager().editToBeUndone(), sortCommand)
       sort.tiedAction = selectCommand
-      sort.tiedActionTiming = 3
+      sort.tiedActionTiming = AbstractUndoableEditWithTiedAction.ALWAYS_SECOND
       Timesheet.timesheetWindow().refreshSortByMenu()
       dsFileUtil.autosave()
    End Sub

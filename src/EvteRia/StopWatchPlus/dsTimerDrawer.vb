@@ -13,7 +13,7 @@ Public Class dsTimerDrawer
     ''' <summary>
     ''' 500 ms times this rate is about 22.7, which CInt rounds to 23 frames on the first slide.
     ''' </summary>
-    Private _fpms As Double = 0.045454545454545456    '/* Frames per millisecond (initial).  Becomes updated, however */'
+    Private _fpms As Double = 1 / 22.0   '/* Frames per millisecond (initial).  Becomes updated, however */'
     Private _titleBarHeight As Integer = 30     '/* The height of the pixel column which runs down the top side of the timer drawer. */'
     Private _edgeWidth As Integer = 2    '/* The width of the pixel column which runs down the far left side of the timer drawer. */'
     Private _edgeBuffer As Integer = 8   '/* Optional area which can be used to force a "margin" onto the drawer before it gets hidden completely. */'

@@ -53,17 +53,16 @@ Public Class dsUpdateCheck
             Dim newVersionNumber As String = dict("versionString")
             ' A missing or non-numeric buildNumber throws here and is reported by the Catch.
             Dim newBuildNumber As Integer = XmlConvert.ToInt32(dict("buildNumber"))
-            Dim currentBuildNumber As Integer = 114
             ' Only a strictly higher build counts as newer; an equal or lower one reports up to
             ' date.
-            If newBuildNumber > currentBuildNumber Then
+            If newBuildNumber > dsStopWatchApp.buildNumber Then
                 If MsgBox("There is a new version of StopWatch Plus (" & newVersionNumber & ") available.  Would you like to download it now?", MsgBoxStyle.YesNo, "Update Found") = MsgBoxResult.Yes Then
                     'download using default brower
                     dsFileUtil.openURL(downloadURL)
                 End If
             Else
                 'up to date
-                MsgBox("This version of StopWatch Plus (StopWatch Plus 1.0.9 - build " & currentBuildNumber & " ) is up to date.")
+                MsgBox("This version of StopWatch Plus (" & dsStopWatchApp.versionNumberString & " - build " & dsStopWatchApp.buildNumber & " ) is up to date.")
             End If
         Catch ex As System.Exception
             If textReader IsNot Nothing Then textReader.Close()
