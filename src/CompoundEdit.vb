@@ -103,7 +103,7 @@ Public Class CompoundEdit
         If count = 0 Then
             Return Nothing
         Else
-            Return CType(edits(CType(count - 1, Integer)), UndoableEdit)
+            Return CType(edits(count - 1), UndoableEdit)
         End If
 
     End Function

@@ -16,7 +16,7 @@ Public Class dsFeeCode
 	''' on these instances being shared.
 	''' </summary>
 	Public Overrides Function create(ByVal value As String) As IdsStringConvertible
-		Return CType(dsKnownRecordItems.KnownItems().getFeeCode(value), IdsStringConvertible)
+		Return dsKnownRecordItems.KnownItems().getFeeCode(value)
 	End Function
 
 	Public Overrides Function copy() As IdsStringConvertible

@@ -14,7 +14,7 @@ Public Class dsRecordStringAdapter
     ''' </summary>
     Public Property jobNumber() As String
         Get
-            Return CType(_record.jobNumber, dsRecordItemSC).ToString
+            Return _record.jobNumber.ToString
         End Get
         Set(ByVal Value As String)
             _record.putItem("job number", Value)
@@ -23,7 +23,7 @@ Public Class dsRecordStringAdapter
 
     Public Property employee() As String
         Get
-            Return CType(_record.employee, dsRecordItemSC).ToString
+            Return _record.employee.ToString
         End Get
         Set(ByVal Value As String)
             _record.putItem("employee", Value)
@@ -32,7 +32,7 @@ Public Class dsRecordStringAdapter
 
     Public Property feeCode() As String
         Get
-            Return CType(_record.feeCode, dsRecordItemSC).ToString
+            Return _record.feeCode.ToString
         End Get
         Set(ByVal Value As String)
             _record.putItem("fee code", Value)
@@ -41,7 +41,7 @@ Public Class dsRecordStringAdapter
 
     Public Property description() As String
         Get
-            Return CType(_record.description, dsRecordItemSC).ToString
+            Return _record.description.ToString
         End Get
         Set(ByVal Value As String)
             _record.putItem("description", Value)

@@ -43,8 +43,7 @@ Public Class dsStopWatchApp
     End Function
 
     Public Sub newTimer()
-        Dim tc As dsTimerController = New dsTimerController(
-           CType(dsTimerWindow.stopwatchWindow.timerUI, IdsTimerUI))
+        Dim tc As dsTimerController = New dsTimerController(dsTimerWindow.stopwatchWindow.timerUI)
         ' add it to the timer array's array
         dsTimerArray.TimerArray.addTimerController(tc)
         ' The title uses the timer number, e.g. "Timer 3". The row selected below is number - 1,

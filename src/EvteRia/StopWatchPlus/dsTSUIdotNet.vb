@@ -227,8 +227,8 @@ Public Class dsTSUIdotNet
       ' Get the size of the print area (which may vary with the page setup for printing.
       Dim size1 As New SizeF
       ' The size comes from the page being printed, with the chosen printer's settings.
-      size1.Width = CType(ppea.PageSettings.Bounds.Width, Single)
-      size1.Height = CType(ppea.PageSettings.Bounds.Height, Single)
+      size1.Width = ppea.PageSettings.Bounds.Width
+      size1.Height = ppea.PageSettings.Bounds.Height
       ' Mono draws text on a printer in points whatever the page unit, and takes the font's size
       ' in hundredths of an inch for points, so there the page is laid out in points with a font
       ' scaled to match.

@@ -120,7 +120,7 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
 			'Now adjust for difference numbering:
 			Dim index As Integer = timerNumber - 1
 			If array.length > index And index >= 0 Then
-				CType(timerUI, IdsTimerUI).browser.selectRow(index)
+				timerUI.browser.selectRow(index)
 				Return True
 			Else
 				Return False
@@ -148,11 +148,11 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
 			If Not timerUI Is Nothing Then
 				Dim rec As dsRecord = _timer.copyOfRecord()
 				With timerUI
-					.setJobNumberEdit(CType(rec.jobNumber, dsRecordItemSC).ToString())
-					.setEmployeeEdit(CType(rec.employee, dsRecordItemSC).ToString())
-					.setFeeCodeEdit(CType(rec.feeCode, dsRecordItemSC).ToString())
+					.setJobNumberEdit(rec.jobNumber.ToString())
+					.setEmployeeEdit(rec.employee.ToString())
+					.setFeeCodeEdit(rec.feeCode.ToString())
 					' Last: each change of the description box copies all four boxes to the timer.
-					.setDescriptionEdit(CType(rec.description, dsRecordItemSC).ToString())
+					.setDescriptionEdit(rec.description.ToString())
 				End With
 			End If
 		End Sub
