@@ -140,10 +140,9 @@ Namespace StopWatchPlus
 
 		Public Overrides Sub redo()
 			If (isInProgress()) Then
-				' With no significant edit ahead, s is Nothing, IndexOf gives -1 and redoTo throws
-				' CannotRedoException.
-				Dim s As UndoableEdit = nextSignificantEdit()
-				redoTo(s)
+				' With no significant edit ahead, nextSignificantEdit is Nothing, IndexOf gives -1 and
+				' redoTo throws CannotRedoException.
+				redoTo(nextSignificantEdit())
 				statusChanged()
 			Else
 				MyBase.redo()
@@ -168,10 +167,9 @@ Namespace StopWatchPlus
 
 		Public Overrides Sub undo()
 			If (isInProgress()) Then
-				' With no significant edit behind, realEdit is Nothing and undoTo throws
+				' With no significant edit behind, lastSignificantEdit is Nothing and undoTo throws
 				' CannotUndoException.
-				Dim realEdit As UndoableEdit = lastSignificantEdit()
-				undoTo(realEdit)
+				undoTo(lastSignificantEdit())
 			Else
 				MyBase.undo()
 				statusChanged()

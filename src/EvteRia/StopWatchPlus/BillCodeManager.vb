@@ -40,9 +40,6 @@ Public Class BillCodeManager
         ' Find out which list (employee, feecode, jobnumber) was updated
         Dim lv As ListView
         lv = CType(identifier, ListView)
-        Dim typeString As String
-        typeString = lv.Text
-
 
         Dim stringsToListView As ArrayList
         stringsToListView = New ArrayList
@@ -209,10 +206,8 @@ Public Class BillCodeManager
         sfDialog.Filter = "Text File (*.txt)|*.txt"
         If sfDialog.ShowDialog = DialogResult.OK Then
             Try
-                Dim filename As String
-                filename = sfDialog.FileName
                 dsFileUtil.writeStringToFile(dsKnownRecordItems.KnownItems.toXML.ToString(), _
-                filename)
+                sfDialog.FileName)
             Catch ex As Exception
                 MessageBox.Show(ex.Message, Text)
             End Try

@@ -392,7 +392,6 @@ Public Class Timesheet
             RedoMenuItem.Enabled = False
             RedoMenuItem.Text = "Can't Redo"
         End If
-        timesheet = Nothing
     End Sub
 
     ''' <summary>
@@ -506,7 +505,6 @@ Public Class Timesheet
                 stopwatch.nextTimerMenuItem.Enabled = False
             End If
         End If
-        tca = Nothing
     End Sub
 
     'private because we also rebuild the dsTimerWindow's menu in the same call
@@ -749,7 +747,6 @@ Public Class Timesheet
             stopwatch.WindowState = FormWindowState.Normal
         End If
         stopwatch.Activate()
-        stopwatch = Nothing
     End Sub
 
     Private Sub ShowStopWatchWindow_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ShowStopWatchWindow.Click
@@ -761,10 +758,8 @@ Public Class Timesheet
     End Sub
 
     Private Sub StopWatchPlusHelpMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem47.Click
-        Dim startString As String
-        startString = "http://www.vendor.example/support/sp_questions.html"
         Try
-            dsFileUtil.openURL(startString)
+            dsFileUtil.openURL("http://www.vendor.example/support/sp_questions.html")
         Catch exc As System.Exception
             'nothing, really 
         End Try
@@ -929,8 +924,7 @@ Public Class Timesheet
                 Console.WriteLine("rowsSelected: caught ArgumentOutOfRangeException")
             End Try
         Next
-        rowsSelected = numRowsSelected
-        Return rowsSelected
+        Return numRowsSelected
     End Function
 
     'The semantics of the method are "the currently active cell"

@@ -38,8 +38,6 @@ Public Class dsDate
 	End Sub
 
 	Public Sub parseInto(ByVal data As String, ByVal localized As Boolean)
-		Dim uselessReturnValue As String = ToString()
-
 		Try
 			If localized Then
 				_date = Date.Parse(data, localFormat)

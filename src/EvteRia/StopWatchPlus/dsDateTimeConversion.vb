@@ -7,8 +7,7 @@ Public Class dsDateTimeConversion
         Get
             ' Computed once and cached, so later time zone changes are not seen.
             If _localEpoch = System.DateTime.MinValue Then
-                Dim date20 As New DateTime(1970, 1, 1, 0, 0, 0, 0)
-                _localEpoch = System.TimeZone.CurrentTimeZone.ToLocalTime(date20)
+                _localEpoch = System.TimeZone.CurrentTimeZone.ToLocalTime(New DateTime(1970, 1, 1, 0, 0, 0, 0))
             End If
             Return _localEpoch
         End Get

@@ -61,8 +61,7 @@ Public Class dsDrawStringArray
         ' The last column wraps. With no columns this is -1, the value prepareToDraw checks as no
         ' wrapping column.
         _wrappingColumnIndex = numColumns - 1
-        Dim colWidths(numColumns - 1) As Single
-        _columnWidths = colWidths
+        _columnWidths = New Single(numColumns - 1) {}
     End Sub
     ''' <summary>
     ''' Draws every page on one surface, each a page height below the one before.
@@ -120,8 +119,7 @@ Public Class dsDrawStringArray
                 For row = 0 To numRows - 1
                     Dim cellStr As dsDrawString = _strings(col, row)
                     cellStr.Width = _pageSize.Width
-                    Dim measureWidth As Single = cellStr.drawnRect(grfx).Width
-                    maxWidth = Math.Max(maxWidth, measureWidth)
+                    maxWidth = Math.Max(maxWidth, cellStr.drawnRect(grfx).Width)
                 Next
                 _columnWidths(col) = maxWidth
                 ' e.g. a page width of 700 and a left margin of 20 with fixed columns 100 and 150

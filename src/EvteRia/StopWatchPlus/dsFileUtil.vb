@@ -392,11 +392,9 @@ Public Class dsFileUtil
 
     Public Shared Function readStringFromFile(ByVal filePath As String) As String
         Dim inStream As New IO.StreamReader(filePath)
-        Dim temp As String = ""
         Dim total As String = ""
         While inStream.Peek <> -1
-            temp = inStream.ReadLine()
-            total = total + temp + "\n"
+            total = total + inStream.ReadLine() + "\n"
         End While
         inStream.Close()
         Return total

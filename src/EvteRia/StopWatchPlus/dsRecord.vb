@@ -132,16 +132,14 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
         ''' </summary>
         Public Sub New(ByVal d As dsDate, ByVal duration As dsTime, ByVal employee As dsEmployee, _
                        ByVal jobNumber As dsJobNumber, ByVal feeCode As dsFeeCode, ByVal description As dsDescription)
-            Dim HD As Hashtable
             hashData = New Hashtable(6)
-            HD = hashData
             ' Add throws on a duplicate key, which cannot happen on this freshly made table.
-            HD.Add(DATE_STRING, d)
-            HD.Add(DURATION_STRING, duration)
-            HD.Add(EMPLOYEE_STRING, employee)
-            HD.Add(JOB_NUMBER_STRING, jobNumber)
-            HD.Add(FEE_CODE_STRING, feeCode)
-            HD.Add(DESCRIPTION_STRING, description)
+            hashData.Add(DATE_STRING, d)
+            hashData.Add(DURATION_STRING, duration)
+            hashData.Add(EMPLOYEE_STRING, employee)
+            hashData.Add(JOB_NUMBER_STRING, jobNumber)
+            hashData.Add(FEE_CODE_STRING, feeCode)
+            hashData.Add(DESCRIPTION_STRING, description)
         End Sub
 
         ' allow outsiders access to changes
@@ -311,16 +309,7 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
 
         Public Property dateValue() As dsDate
             Get
-                Dim x As Object
-                Dim dt As dsDate
-                Dim y, z As String
-
-                x = getItem(Me.DATE_STRING)
-                dt = CType(x, dsDate)
-                y = dt.ToString
-                z = x.ToString
-
-                Return dt
+                Return CType(getItem(Me.DATE_STRING), dsDate)
             End Get
             Set(ByVal dt As dsDate)
                 ' The date is passed in its localized form, unlike the other setters, which use
@@ -362,9 +351,7 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
 
         End Function
         Private Function readRecItem(ByVal rx As dsXMLEntity, ByVal name As String) As dsRecordItemSC
-            Dim s As String
-            s = rx.getChildValue(name)
-            Return dsKnownRecordItems.KnownItems.getAnonymousRecordItem(name, s)
+            Return dsKnownRecordItems.KnownItems.getAnonymousRecordItem(name, rx.getChildValue(name))
         End Function
         Public Sub initWithXML(ByVal rx As dsXMLEntity)
             Dim de As New dsDescription(rx.getChildValue(DESCRIPTION_STRING))
@@ -386,12 +373,8 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
             End With
         End Sub
         Public Sub initWithXML(ByVal str As String)
-            Dim px As dsXMLParser
-            Dim rx As dsXMLEntity
-
-            px = New dsXMLParser
-            rx = px.parse(str)
-            initWithXML(rx)
+            Dim parser As New dsXMLParser
+            initWithXML(parser.parse(str))
         End Sub
 
     End Class

@@ -87,9 +87,7 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
 
         Private ReadOnly Property name() As String
             Get
-                Dim c As String
-                c = String.Copy(Me.itemName)
-                Return c
+                Return String.Copy(Me.itemName)
             End Get
         End Property
         Public MustOverride Function copy() As IdsStringConvertible Implements IdsStringConvertible.copy
@@ -100,9 +98,7 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
             val = replacementStringForString(string.Copy(data))
         End Sub
         Public Overrides Function ToString() As String Implements IdsStringConvertible.toStringDS
-            Dim s As String
-            s = String.Copy(val)
-            Return s
+            Return String.Copy(val)
         End Function
         Public Function replacementStringForString(ByVal stringToBeCorrected As String) As String Implements IdsStringConvertible.replacementStringForString
             Dim t As String = stringToBeCorrected

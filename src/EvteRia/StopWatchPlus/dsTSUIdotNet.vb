@@ -108,7 +108,6 @@ Public Class dsTSUIdotNet
          For column = 0 To 5
             tmpArray(column, i1) = rowArray(column)
          Next
-         ts = Nothing
       Next
       stringArray = tmpArray
       entryCount = selection1.Length()
@@ -170,11 +169,9 @@ Public Class dsTSUIdotNet
          Else
             Dim rows(rowList.Count() - 1) As Integer
             Dim i1 As Integer = 0
-            Dim row As Integer
             Dim enum1 As IEnumerator = rowList.GetEnumerator()
             While (enum1.MoveNext)
-               row = CType(enum1.Current, Integer)
-               rows(i1) = row
+               rows(i1) = CType(enum1.Current, Integer)
                i1 = i1 + 1
             End While
             selectedRows = rows

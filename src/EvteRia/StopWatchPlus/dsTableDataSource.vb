@@ -51,8 +51,7 @@ Public Class dsTableDataSource
       Dim base As IEnumerator = table.GetEnumerator
       Dim l As New ArrayList
       While base.MoveNext
-         Dim record As dsRecordStringAdapter = New dsRecordStringAdapter(CType(base.Current, dsRecord))
-         l.Add(record)
+         l.Add(New dsRecordStringAdapter(CType(base.Current, dsRecord)))
       End While
       Return (l.GetEnumerator)
    End Function

@@ -354,7 +354,6 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
 				Return sortedList
 			End Get
 			Set(ByVal NewOrder As ArrayList)
-				Dim oldOrder As ArrayList = sortedList
 				sortedList = NewOrder
 			End Set
 		End Property

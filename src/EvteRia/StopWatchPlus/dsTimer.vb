@@ -105,9 +105,7 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
                 ' Every read sets a new date and the current elapsed duration on the record. It
                 ' may raise recordModified as a result.
                 _record.dateValue = New dsDate
-                Dim s As String
-                s = (New dsTime(timeRunningInSeconds)).ToString
-                _record.putItem(dsRecord.DURATION_STRING, s)
+                _record.putItem(dsRecord.DURATION_STRING, (New dsTime(timeRunningInSeconds)).ToString)
 
                 Return _record
             End Get
@@ -212,15 +210,12 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
         End Sub
 
         Public Sub initWithXML(ByVal xmlString As String) Implements IdsXMLCreatable.initWithXML
-            Dim px As dsXMLParser
-            Dim wx As dsXMLEntity
-            px = New dsXMLParser
-            wx = px.parse(xmlString)
-            initWithXML(wx)
+            Dim parser As New dsXMLParser
+            initWithXML(parser.parse(xmlString))
         End Sub
         Public Sub initWithXML(ByVal xml As dsXMLEntity) Implements IdsXMLCreatable.initWithXML
             Dim isStarted As Boolean
-            Dim startedAt, r As Long
+            Dim startedAt As Long
             Dim recordXML As dsXMLEntity
 
             ' Missing values default to stopped, drawer closed and detail mode on. The constructor
@@ -239,8 +234,7 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
                 startTime = startedAt
             Else
                 ' When stopped, the basis holds accumulated milliseconds, kept as a Long.
-                r = startedAt
-                timeRunning = r
+                timeRunning = startedAt
             End If
             ' which timer
             Me.title = xml.getChildValue("title", "Timer")
@@ -254,7 +248,6 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
         End Sub
         Public Function toXML() As dsXMLEntity Implements IdsXMLCreatable.toXML
             Dim ex As dsXMLEntity
-            Dim rec As dsXMLEntity
 
             ex = New dsXMLEntity("timer")
             ex.addBooleanChild("started", _started)
@@ -280,8 +273,7 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
             ex.addChild("title", _title)
             ' The record is written without a refresh. On load, the duration is rebuilt from
             ' timeBasis.
-            rec = _record.toXML
-            ex.addChild(rec)
+            ex.addChild(_record.toXML)
 
             Return ex
         End Function

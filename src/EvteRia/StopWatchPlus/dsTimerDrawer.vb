@@ -178,8 +178,6 @@ Public Class dsTimerDrawer
     End Sub
 
     Public Sub refreshLocationRelativeToParent(Optional ByVal shouldRedraw As Boolean = True)
-        Dim parent As Form = _parentForm
-
         ' With right edges aligned, the drawer lies fully behind the parent.
         If Me._hidden Then 'Then hide the timer drawer second from the edge of the parent form'
             Me.Left = leftWithRightSidesAligned()
@@ -192,12 +190,10 @@ Public Class dsTimerDrawer
             End If
 
             'And now, set the top and height of the widget to match that of the form it is attached to
-            Me.Top = parent.Top + scalePixelCount(_titleBarHeight)
+            Me.Top = _parentForm.Top + scalePixelCount(_titleBarHeight)
             ' The drawer sits below the 30 px title area and is 34 px shorter than the parent.
-            Me.Height = parent.Height - scalePixelCount(_titleBarHeight + 2 * _edgeWidth)
+            Me.Height = _parentForm.Height - scalePixelCount(_titleBarHeight + 2 * _edgeWidth)
         End If
-
-        parent = Nothing
 
         If shouldRedraw Then
             Me.Refresh()
@@ -248,7 +244,6 @@ Public Class dsTimerDrawer
     Public Sub openDrawer()
         ' Opening only happens from NOT_OPEN, so repeated calls while open do nothing.
         If Me._state = NOT_OPEN Then    'We can assume that the drawer is closed if _state == NONE: otherwise it would be open'
-            Dim startTime As Long = dsDateTimeConversion.currentTimeMillis()
             Me.Visible = True
             Me.Refresh()
 
@@ -256,11 +251,9 @@ Public Class dsTimerDrawer
             ' behind it.
             _parentForm.BringToFront()
 
-            Dim parent As Form = _parentForm    'Speed optimization'
-
             'Set up the top and height of the widget to match that of the form it is attached to
-            Me.Top = parent.Top + scalePixelCount(Me._titleBarHeight)
-            Me.Height = parent.Height - scalePixelCount(Me._titleBarHeight + 2 * Me._edgeWidth)
+            Me.Top = _parentForm.Top + scalePixelCount(Me._titleBarHeight)
+            Me.Height = _parentForm.Height - scalePixelCount(Me._titleBarHeight + 2 * Me._edgeWidth)
 
             'Then move it according to the one side that we know it is NOT on.'
             If Me._xOffset <= 0 Then
@@ -281,9 +274,6 @@ Public Class dsTimerDrawer
                 Me._state = LEFT_OPEN
             End If
 
-            parent = Nothing
-
-            Dim endTime As Long = dsDateTimeConversion.currentTimeMillis()
             Me._hidden = False
             ' The dsTimerArray flag is set only after the slide has finished.
             dsTimerArray.TimerArray().drawerOpen = True
@@ -309,11 +299,9 @@ Public Class dsTimerDrawer
                 Me._xOffset = Me.Width - scalePixelCount(Me._edgeBuffer)
             End If
 
-            Dim parent As Form = _parentForm
-
             'Set up the top and height of the widget to match that of the form it is attached to
-            Me.Top = parent.Top + scalePixelCount(Me._titleBarHeight)
-            Me.Height = parent.Height - scalePixelCount(Me._titleBarHeight + 2 * Me._edgeWidth)
+            Me.Top = _parentForm.Top + scalePixelCount(Me._titleBarHeight)
+            Me.Height = _parentForm.Height - scalePixelCount(Me._titleBarHeight + 2 * Me._edgeWidth)
 
             If Me._state = RIGHT_OPEN Then   'We can assume that the drawer is RIGHT_OPEN if the Widget state is RIGHT_OPEN.'
                 'This sets the drawer to be closed. It moves it fully to the edge of the parent form and hides it.
@@ -321,8 +309,6 @@ Public Class dsTimerDrawer
             Else
                 animateSlideMovement(leftOpenLeft(), leftWithRightSidesAligned(), Me._timeToOpen)
             End If
-
-            parent = Nothing
 
             ' The drawer is hidden only after the slide back behind the parent has finished.
             Me.Visible = False

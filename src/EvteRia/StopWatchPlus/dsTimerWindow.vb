@@ -303,7 +303,6 @@ Public Class dsTimerWindow
             bttn.BackgroundImage = namesToImages(buttonsToNames(bttn))
         Next
 
-        Dim threeButtons() As PictureBox = {closeButton, minimizeButton, maximizeButton}
         With buttonsToNames
             .Add(closeButton, "close")
             .Add(minimizeButton, "minimize")
@@ -448,7 +447,6 @@ Public Class dsTimerWindow
         ' a press on the form body as a press on a title bar. That lets this borderless form
         ' (FormBorderStyle None) be dragged.
         NativeMethods.SendMessage(Me.Handle, WM_NCLBUTTONDOWN, HTCAPTION, 0)
-        Dim drawerOpen As Boolean = dsTimerDrawer.timerDrawer.drawerOpen
 
     End Sub
 
@@ -832,7 +830,6 @@ Public Class dsTimerWindow
         If _ui.timer.running Then
             startTimeRefresher()
         Else
-            Dim totalRunning As Long = dsTimerArray.TimerArray.length
             stopTimeRefresher()
         End If
 
@@ -886,13 +883,12 @@ Public Class dsTimerWindow
     End Sub
 
     Private Function stringWidthInTimeDisplay(ByVal str As String) As Single
-        Dim labelStr As String = str
         Dim labelFont As Font = Me.Label1.Font
         ' The 5000-wide layout box keeps MeasureString from wrapping, so the result is the full
         ' single-line width.
         Dim computationBox As New SizeF(5000, Me.Label1.Height)
         Dim labelGraphics As Graphics = Graphics.FromHwnd(Me.Label1.Handle)
-        Dim width As Single = labelGraphics.MeasureString(labelStr, _
+        Dim width As Single = labelGraphics.MeasureString(str, _
                                                             labelFont, _
                                                             computationBox).Width
         labelGraphics.Dispose()

@@ -67,8 +67,7 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
 		End Sub
 
 		Public Sub addCharacters(ByVal ch() As Char)
-			Dim s As String = New String(ch)
-			addCharacters(s)
+			addCharacters(New String(ch))
 		End Sub
 
 		Public Sub addCharacters(ByVal str As String)

@@ -97,9 +97,7 @@ Public Class dsXMLParser
             If endOfTag <> -1 Then
                 nextTagIndex = nextTagStart
                 ' Everything between '<' and '>' becomes the name, so "<a x>" has the name "a x".
-                Dim tn As String = str.Substring(nextTagStart + 1, endOfTag - nextTagStart - 1)
-
-                nextTagName = tn
+                nextTagName = str.Substring(nextTagStart + 1, endOfTag - nextTagStart - 1)
                 Return True
             End If
         End If
