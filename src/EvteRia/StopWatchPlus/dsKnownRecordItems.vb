@@ -22,7 +22,7 @@ Public Class dsKnownRecordItems
 	Private feeSubscriberHash As New Hashtable
 	Private jobSubscriberHash As New Hashtable
 
-	Private kri As HashTable
+	Private listsByColumn As HashTable
 
     Public Shared Function KnownItems() As dsKnownRecordItems
         If sharedKRI Is Nothing Then
@@ -39,10 +39,10 @@ Public Class dsKnownRecordItems
 		feeCodeStrings_ = New ArrayList
 		jobNumberStrings_ = New ArrayList
 		' Column names used by the other methods must match these three keys exactly.
-		kri = New Hashtable(3)
-		kri.Add("employee", employees)
-		kri.Add("fee code", feeCodes)
-		kri.Add("job number", jobNumbers)
+		listsByColumn = New Hashtable(3)
+		listsByColumn.Add("employee", employees)
+		listsByColumn.Add("fee code", feeCodes)
+		listsByColumn.Add("job number", jobNumbers)
 	End Sub
 
 	Public Sub clear()
@@ -73,7 +73,7 @@ Public Class dsKnownRecordItems
 	End Function
 	
 	Public Function removeItem(ByVal columnName As String, ByVal index As Integer) As IdsStringConvertible
-		Dim list As SortedList = kri.Item(columnName)
+		Dim list As SortedList = listsByColumn.Item(columnName)
 
 		If index >= 0 And index < list.Count Then
 			Dim item As IdsStringConvertible = list.GetByIndex(index)
@@ -196,7 +196,7 @@ Public Class dsKnownRecordItems
 
 	Public Function getItem(ByVal columnName As String, ByVal index As Integer) As IdsStringConvertible
 
-		Dim list As SortedList = kri.Item(columnName)
+		Dim list As SortedList = listsByColumn.Item(columnName)
 		If index >= 0 And index < list.Count Then
 			Return list.GetByIndex(index)
 		End If
@@ -206,7 +206,7 @@ Public Class dsKnownRecordItems
 	Public Function getItem(ByVal columnName As String, ByVal stringValue As String) As IdsStringConvertible
 
 		' Looks up the raw string without normalizing it. A missing key returns Nothing.
-		Return DirectCast(kri.Item(columnName), SortedList).Item(stringValue)
+		Return DirectCast(listsByColumn.Item(columnName), SortedList).Item(stringValue)
 	End Function
 
     Public Function getEmployee(ByVal index As Integer) As dsEmployee
@@ -227,7 +227,7 @@ Public Class dsKnownRecordItems
 
 	Public Function getItemBeginningWithString(ByVal inColumn As String, ByVal partialItemString As String) As IdsStringConvertible
 
-		Dim list As SortedList = kri.Item(inColumn)
+		Dim list As SortedList = listsByColumn.Item(inColumn)
 		If list Is Nothing Then
 			Return Nothing
 		End If
@@ -338,7 +338,7 @@ Public Class dsKnownRecordItems
     ' This function creates a new array every time it is called, and populates it with the
     ' string representations of all the objects in the list specified by columnName.
     Public Function itemStrings(ByVal columnName As String) As ArrayList
-        Dim list As SortedList = kri.Item(columnName)
+        Dim list As SortedList = listsByColumn.Item(columnName)
 		Dim array As New ArrayList
 		Dim j As Integer
 		Dim count As Integer = list.Count
@@ -353,7 +353,7 @@ Public Class dsKnownRecordItems
     ' Returns the number of objects in the list specified by columnName.
 	Default Public ReadOnly Property listCount(ByVal columnName As String) As Integer
 		Get
-            Dim list As SortedList = kri.Item(columnName)
+            Dim list As SortedList = listsByColumn.Item(columnName)
 			Return list.Count()
 		End Get
 	End Property
@@ -370,7 +370,7 @@ Public Class dsKnownRecordItems
         removedItem.parseInto(replacement)
         ' The item is added straight to the sorted list, and the string list and subscribers
         ' follow as they do for an addition.
-        Dim list As SortedList = kri.Item(columnName)
+        Dim list As SortedList = listsByColumn.Item(columnName)
         If list.ContainsKey(removedItem.toStringDS) = False Then
             list.Add(removedItem.toStringDS, removedItem)
         End If
@@ -420,24 +420,24 @@ Public Class dsKnownRecordItems
 	End Function
 
     ' Initialize this object with an XML entity.
-	Public Sub initWithXML(ByVal kri As dsXMLEntity) Implements IdsXMLCreatable.initWithXML
+	Public Sub initWithXML(ByVal xml As dsXMLEntity) Implements IdsXMLCreatable.initWithXML
 		Dim code As dsXMLEntity
         ' Add data to this Known Record Items instance.
-		If kri.containsChildWithName("job numbers") Then
-			Dim jobNumbs As ArrayList = kri.getChild("job numbers").children
-			For Each code In jobNumbs
+		If xml.containsChildWithName("job numbers") Then
+			Dim jobs As ArrayList = xml.getChild("job numbers").children
+			For Each code In jobs
 				getJobNumber(code.value)
 			Next
 		End If
-		If kri.containsChildWithName("employees") Then
-			Dim emps As ArrayList = kri.getChild("employees").children
+		If xml.containsChildWithName("employees") Then
+			Dim emps As ArrayList = xml.getChild("employees").children
 			For Each code In emps
 				getEmployee(code.value)
 			Next
 		End If
 
-		If kri.containsChildWithName("fee codes") Then
-			Dim fees As ArrayList = kri.getChild("fee codes").children
+		If xml.containsChildWithName("fee codes") Then
+			Dim fees As ArrayList = xml.getChild("fee codes").children
 			For Each code In fees
 				getFeeCode(code.value)
 			Next

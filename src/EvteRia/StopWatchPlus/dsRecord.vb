@@ -179,13 +179,13 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
         ''' </summary>
         Overrides Function equals(ByVal obj As Object) As Boolean
             Dim e As String
-            Dim enum1 As IEnumerator
+            Dim keyEnumerator As IEnumerator
             Dim b As dsRecord
             If Me.GetType.IsInstanceOfType(obj) Then
                 b = obj
-                enum1 = hashData.Keys.GetEnumerator()
-                While enum1.MoveNext
-                    e = enum1.Current
+                keyEnumerator = hashData.Keys.GetEnumerator()
+                While keyEnumerator.MoveNext
+                    e = keyEnumerator.Current
                     If Not (b.getItem(e).equals(Me.getItem(e))) Then
                         Return False
                     End If
@@ -334,15 +334,15 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
         Public Function toXML() As dsXMLEntity
             Dim recordXML As dsXMLEntity
             Dim child As IdsStringConvertible
-            Dim enum1 As IEnumerator
+            Dim keyEnumerator As IEnumerator
             Dim key As String
 
             recordXML = New dsXMLEntity("record")
             ' Children follow the Hashtable's key order, which is not fixed. initWithXML reads
             ' children by name, so the order does not matter.
-            enum1 = hashData.Keys.GetEnumerator
-            While enum1.MoveNext()
-                key = enum1.Current
+            keyEnumerator = hashData.Keys.GetEnumerator
+            While keyEnumerator.MoveNext()
+                key = keyEnumerator.Current
                 child = hashData.Item(key)
                 recordXML.addChild(key, child.toStringDS)
             End While

@@ -80,37 +80,37 @@ Public Class dsTSUIdotNet
 
    ' Private Functions
    Private Sub _copyStringArrayForPrinting(ByVal selectionOnly As Boolean)
-      Dim selection1() As Integer
+      Dim selection() As Integer
       If selectionOnly Then
-         selection1 = selectedRows()
-         If selection1 Is Nothing Then selectionOnly = False
+         selection = selectedRows()
+         If selection Is Nothing Then selectionOnly = False
       Else
-         Dim tmp() As Integer = New Integer(dsTimeSheet.sharedTimeSheet.size() - 1) {}
+         Dim allRows() As Integer = New Integer(dsTimeSheet.sharedTimeSheet.size() - 1) {}
          Dim i As Integer
-         For i = 0 To tmp.Length - 1
-            tmp(i) = i
+         For i = 0 To allRows.Length - 1
+            allRows(i) = i
          Next
-         selection1 = tmp
+         selection = allRows
       End If
 
       ' Stored as (column, row) with six columns: date, duration, employee, fee code, job number
       ' and description.
-      Dim tmpArray(,) As String = New String(5, selection1.Length - 1) {}
+      Dim strings(,) As String = New String(5, selection.Length - 1) {}
       Dim dur As New dsTime(0)
-      Dim i1 As Integer
+      Dim index As Integer
       Dim column As Integer
-      For i1 = 0 To selection1.Length - 1
-         Dim rec As Integer = selection1(i1)
+      For index = 0 To selection.Length - 1
+         Dim rowIndex As Integer = selection(index)
          Dim ts As dsTimeSheet = dsTimeSheet.sharedTimeSheet()
-         Dim rowArray() As String = New String() {ts.getCell(rec, "date").toStringDS, ts.getCell(rec, "duration").toStringDS, ts.getCell(rec, "employee").toStringDS, ts.getCell(rec, "fee code").toStringDS, ts.getCell(rec, "job number").toStringDS, ts.getCell(rec, "description").toStringDS}
+         Dim rowArray() As String = New String() {ts.getCell(rowIndex, "date").toStringDS, ts.getCell(rowIndex, "duration").toStringDS, ts.getCell(rowIndex, "employee").toStringDS, ts.getCell(rowIndex, "fee code").toStringDS, ts.getCell(rowIndex, "job number").toStringDS, ts.getCell(rowIndex, "description").toStringDS}
          ' The total covers only the rows being printed.
-         dur = dsTime.add(dur, ts.row(rec).duration)
+         dur = dsTime.add(dur, ts.row(rowIndex).duration)
          For column = 0 To 5
-            tmpArray(column, i1) = rowArray(column)
+            strings(column, index) = rowArray(column)
          Next
       Next
-      stringArray = tmpArray
-      entryCount = selection1.Length()
+      stringArray = strings
+      entryCount = selection.Length()
       durationString = dur.ToString()
    End Sub
 
@@ -168,11 +168,11 @@ Public Class dsTSUIdotNet
             selectedRows = New Integer() {}
          Else
             Dim rows(rowList.Count() - 1) As Integer
-            Dim i1 As Integer = 0
-            Dim enum1 As IEnumerator = rowList.GetEnumerator()
-            While (enum1.MoveNext)
-               rows(i1) = CType(enum1.Current, Integer)
-               i1 = i1 + 1
+            Dim index As Integer = 0
+            Dim rowEnumerator As IEnumerator = rowList.GetEnumerator()
+            While (rowEnumerator.MoveNext)
+               rows(index) = CType(rowEnumerator.Current, Integer)
+               index = index + 1
             End While
             selectedRows = rows
          End If
@@ -190,12 +190,12 @@ Public Class dsTSUIdotNet
    Public Function selectedRecords() As dsRecord()
       Dim ts As dsTimeSheet = dsTimeSheet.sharedTimeSheet()
       Dim selection() As Integer = selectedRows()
-      Dim rv(selection.Length - 1) As dsRecord
-      Dim i1 As Integer
-      For i1 = 0 To selection.Length - 1
-         rv(i1) = ts(selection(i1))
+      Dim records(selection.Length - 1) As dsRecord
+      Dim index As Integer
+      For index = 0 To selection.Length - 1
+         records(index) = ts(selection(index))
       Next
-      selectedRecords = rv
+      selectedRecords = records
    End Function
 
    Public Sub setSortBy(ByVal sortBy As String)
@@ -222,17 +222,17 @@ Public Class dsTSUIdotNet
       ' Get the graphics object
       Dim grfx As Graphics = ppea.Graphics
       ' Get the size of the print area (which may vary with the page setup for printing.
-      Dim size1 As New SizeF
+      Dim pageSize As New SizeF
       ' The size comes from the page being printed, with the chosen printer's settings.
-      size1.Width = ppea.PageSettings.Bounds.Width
-      size1.Height = ppea.PageSettings.Bounds.Height
+      pageSize.Width = ppea.PageSettings.Bounds.Width
+      pageSize.Height = ppea.PageSettings.Bounds.Height
       ' Mono draws text on a printer in points whatever the page unit, and takes the font's size
       ' in hundredths of an inch for points, so there the page is laid out in points with a font
       ' scaled to match.
       Dim pageFont As Font = fnt
       If Type.GetType("Mono.Runtime") IsNot Nothing And Not printDoc.PrintController.IsPreview Then
          grfx.PageUnit = GraphicsUnit.Point
-         size1 = New SizeF(size1.Width * 0.72F, size1.Height * 0.72F)
+         pageSize = New SizeF(pageSize.Width * 0.72F, pageSize.Height * 0.72F)
          pageFont = New Font(fnt.FontFamily, fnt.SizeInPoints * 0.72F, fnt.Style)
       End If
 
@@ -247,7 +247,7 @@ Public Class dsTSUIdotNet
       If printView Is Nothing Then
          ' The view is built on the first page and reused for the rest of the job. Each page
          ' brings a new Graphics, so only that is swapped.
-         printView = New dsPrintView(stringArray, size1, pageFont, grfx, entryCount, durationString, inPortraitMode)
+         printView = New dsPrintView(stringArray, pageSize, pageFont, grfx, entryCount, durationString, inPortraitMode)
       Else
          printView.grfx = grfx
       End If

@@ -281,8 +281,8 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
 			Dim index As Integer = (startIndex + toIndex) \ 2
 
 			Dim indexItem As IdsStringConvertible = CType(list(index), dsRecord).getItem(sortBy)
-			Dim newN As IdsStringConvertible = newItem.getItem(sortBy)
-			Dim indexArrangement As Integer = indexItem.compareTo(newN)
+			Dim newItemKey As IdsStringConvertible = newItem.getItem(sortBy)
+			Dim indexArrangement As Integer = indexItem.compareTo(newItemKey)
 
 			If indexArrangement > 0 Then
 				'Keep lower half
@@ -321,19 +321,19 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
 			Set(ByVal Value As dsRecord)
 				' Replacing a row is a delete followed by an insert at the same index, wrapped so
 				' one undo reverts both.
-				Dim u As New CompoundEdit()
-				Dim d1 As New deleteCommand(Me, index)
-				Dim i2 As New insertCommand(Me, Value, index)
-				u.addEdit(d1)
-				u.addEdit(i2)
-				u.endEdit()
-				um.addEdit(u)
+				Dim edit As New CompoundEdit()
+				Dim deletion As New deleteCommand(Me, index)
+				Dim insertion As New insertCommand(Me, Value, index)
+				edit.addEdit(deletion)
+				edit.addEdit(insertion)
+				edit.endEdit()
+				um.addEdit(edit)
 			End Set
 		End Property
 
 		Public Sub insertInRows(ByVal value As dsRecord, ByVal index As Integer)
-			Dim u As New insertCommand(Me, value, index)
-			um.addEdit(u)
+			Dim cmd As New insertCommand(Me, value, index)
+			um.addEdit(cmd)
 		End Sub
 
 		Public Sub insertInRowsWithoutUndoRegistration(ByVal rec As dsRecord, ByVal index As Integer)
@@ -404,12 +404,12 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
 		Public Function setCellWithoutUndoRegistration(ByVal rowIndex As Integer, ByVal columnName As String, ByVal newValue As String) As IdsStringConvertible
 			Dim rec As dsRecord = CType(sortedList(rowIndex), dsRecord)
 			dirty = True
-			Dim items As IdsStringConvertible = rec.putItem(columnName, newValue)
+			Dim previousItem As IdsStringConvertible = rec.putItem(columnName, newValue)
 			Console.Out.WriteLine("setCell: " & rowIndex.ToString() & ", " & columnName & " -- " & Convert.ToString(row(rowIndex).getItem(columnName)))
 			If Not changeListener Is Nothing Then
 				changeListener.OnListChanged(New ListChangedEventArgs(ListChangedType.ItemChanged, rowIndex))
 			End If
-			Return items
+			Return previousItem
 		End Function
 
 		Public Property sortBy() As String
@@ -522,16 +522,16 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
 				Dim ai As Integer = indexOf(CType(a, dsRecord))
 				Dim bi As Integer = indexOf(CType(b, dsRecord))
 
-				Dim rr As Integer
+				Dim indexOrder As Integer
 				If ai = -1 Then
-					rr = 1
+					indexOrder = 1
 				ElseIf bi = -1 Then
-					rr = -1
+					indexOrder = -1
 				Else
-					rr = ai.CompareTo(bi)
+					indexOrder = ai.CompareTo(bi)
 				End If
 
-				Return rr
+				Return indexOrder
 			Else
 				Return result
 			End If

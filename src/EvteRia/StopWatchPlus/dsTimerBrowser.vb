@@ -137,13 +137,13 @@ Public Class dsTimerBrowser
    ''' </summary>
    Public ReadOnly Property selectedRows() As Integer() Implements IdsTimerBrowser.selectedRows
       Get
-         Dim enum1 As IEnumerator = _listView.SelectedIndices.GetEnumerator()
+         Dim indexEnumerator As IEnumerator = _listView.SelectedIndices.GetEnumerator()
          Dim count As Integer = _listView.SelectedIndices.Count
          Dim rows As Integer() = New Integer(count - 1) {}
          Dim i As Integer
          For i = 0 To count - 1
-            enum1.MoveNext()
-            rows(i) = CInt(enum1.Current)
+            indexEnumerator.MoveNext()
+            rows(i) = CInt(indexEnumerator.Current)
          Next
          Return rows
       End Get

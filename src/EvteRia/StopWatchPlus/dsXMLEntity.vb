@@ -177,15 +177,15 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
 
 		Public Function ToString(ByVal tabs As Integer) As String
 			Dim out As String = ""
-			Dim levelZero As Boolean = False
+			Dim hasTags As Boolean = False
 			' Text is escaped on output only.
 			Dim sVal As String = If(stringValue Is Nothing,
 									   "", dsXMLParser.escapeString(stringValue))
 
 			' An empty name writes the content only, with no tags.
-			If Not name.Equals("") Then levelZero = True
+			If Not name.Equals("") Then hasTags = True
 
-			If levelZero Then out = "<" & name & ">"
+			If hasTags Then out = "<" & name & ">"
 			Dim childCount As Integer = childrenArray.Count
 			Dim tabString As String = ""
 			For i As Integer = 1 To tabs
@@ -197,9 +197,9 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
 			' A leaf prints on one line as <name>value</name>; with children, each child goes on
 			' its own line one tab deeper, and the closing tag goes on a new line at this entity's
 			' depth.
-			If childCount = 0 And levelZero Then
+			If childCount = 0 And hasTags Then
 				out = out & sVal & "</" & name & ">"
-			ElseIf levelZero Then
+			ElseIf hasTags Then
 				out = out & _newline & tabString & sVal & "</" & name & ">"
 			Else
 				out &= sVal

@@ -41,21 +41,21 @@ Public Class dsXMLParser
                 ' The closing tag is matched case-insensitively, skipping one closing tag for each
                 ' element of the same name opened inside.
                 Dim upper As String = str.ToUpper
-                Dim child As Integer = upper.IndexOf("</" & nextTagName.ToUpper & ">", lastIndex)
-                Dim inner As Integer = upper.IndexOf("<" & nextTagName.ToUpper & ">", lastIndex)
-                While inner <> -1 And inner < child
-                    child = upper.IndexOf("</" & nextTagName.ToUpper & ">", child + 1)
-                    inner = upper.IndexOf("<" & nextTagName.ToUpper & ">", inner + 1)
+                Dim closingIndex As Integer = upper.IndexOf("</" & nextTagName.ToUpper & ">", lastIndex)
+                Dim nestedIndex As Integer = upper.IndexOf("<" & nextTagName.ToUpper & ">", lastIndex)
+                While nestedIndex <> -1 And nestedIndex < closingIndex
+                    closingIndex = upper.IndexOf("</" & nextTagName.ToUpper & ">", closingIndex + 1)
+                    nestedIndex = upper.IndexOf("<" & nextTagName.ToUpper & ">", nestedIndex + 1)
                 End While
                 ' A tag with no closing tag of its own name (a declaration, a comment, a
                 ' self-closing element, a tag with attributes) is skipped.
-                If child = -1 Then Continue While
+                If closingIndex = -1 Then Continue While
                 ' Length of "</name>": "</ab>" is 2 + 3 = 5 characters.
-                Dim lnext As Integer = nextTagName.Length + 3
-                Dim nextIndex As Integer = child + lnext
+                Dim closingTagLength As Integer = nextTagName.Length + 3
+                Dim nextIndex As Integer = closingIndex + closingTagLength
 
 
-                privateParse(str.Substring(lastIndex, child - lastIndex), ent)
+                privateParse(str.Substring(lastIndex, closingIndex - lastIndex), ent)
                 current.addChild(ent)
                 lastIndex = nextIndex
             End While
