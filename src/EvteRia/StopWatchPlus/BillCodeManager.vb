@@ -3,8 +3,8 @@ Public Class BillCodeManager
     Inherits System.Windows.Forms.Form
     Implements IdsListSubscriber
 
-    'A mapping of listviews to strings
-    Private listViewToStrings As New Hashtable
+    'A mapping of listviews to column names
+    Private listViewToColumnName As New Hashtable
 
 #Region " Shared BCM code "
     ' This code is for the Shared bill code manager
@@ -67,8 +67,8 @@ Public Class BillCodeManager
         Dim itemsToRemove As New ArrayList
         Dim indexesOfExistingItems As New ArrayList
 
-        ' Reads the module name stored in Load. Before Load runs this is Nothing.
-        Dim itemModule As String = CType(listViewToStrings(lv), String)
+        ' Reads the column name stored in Load. Before Load runs this is Nothing.
+        Dim columnName As String = CType(listViewToColumnName(lv), String)
 
         ' First loop over the items in the ListView and compare their text
         ' to that in the list of Strings.  If the text is not in the list
@@ -89,12 +89,12 @@ Public Class BillCodeManager
             If Not (indexesOfExistingItems.Contains(i)) Then
                 Dim newItem As New ListViewItem
 
-                Dim stringsObject As dsRecordItemSC = _
-                    CType(dsKnownRecordItems.KnownItems.getItem(itemModule, _
+                Dim code As dsRecordItemSC = _
+                    CType(dsKnownRecordItems.KnownItems.getItem(columnName, _
                     CStr(itemList.Item(i))), dsRecordItemSC)
 
-                newItem.Tag = stringsObject
-                newItem.Text = stringsObject.ToString
+                newItem.Tag = code
+                newItem.Text = code.ToString
                 ' Inserts at the item's position in itemList, so new rows keep the store's order.
                 lv.Items.Insert(i, newItem)
             End If
@@ -108,15 +108,15 @@ Public Class BillCodeManager
                 lv.Items.Remove(currentItem)
             Else
                 ' Update the item to the current value
-                Dim stringsConvertibleObject As IdsStringConvertible = CType(currentItem.Tag, IdsStringConvertible)
+                Dim code As IdsStringConvertible = CType(currentItem.Tag, IdsStringConvertible)
                 ' Every row's Tag must implement IdsStringConvertible, or this cast fails.
-                If Not currentItem.Text.Equals(stringsConvertibleObject.toStringDS) Then
-                    currentItem.Text = stringsConvertibleObject.toStringDS
+                If Not currentItem.Text.Equals(code.toStringDS) Then
+                    currentItem.Text = code.toStringDS
                 End If
                 ' The sub-item from the last update is replaced, not added to.
                 If currentItem.SubItems.Count > 1 Then currentItem.SubItems.RemoveAt(1)
                 currentItem.SubItems.Insert(1, _
-                    New ListViewItem.ListViewSubItem(currentItem, stringsConvertibleObject.toStringDS()))
+                    New ListViewItem.ListViewSubItem(currentItem, code.toStringDS()))
             End If
         Next currentItem
     End Sub
@@ -124,8 +124,8 @@ Public Class BillCodeManager
     Private Sub BillCodeManager_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Icon = dsFileUtil.iconFromResourceName("StopWatch.ico")
 
-        ' Add the mapping of listviews to stringmodules
-        With Me.listViewToStrings
+        ' Add the mapping of listviews to column names
+        With Me.listViewToColumnName
             .Add(employeeListView, "employee")
             .Add(feeCodeListView, "fee code")
             .Add(jobNumberListView, "job number")
@@ -149,7 +149,7 @@ Public Class BillCodeManager
         End With
 
         ' Subscribing after the mapping is filled means a notification can always find the list's
-        ' module name.
+        ' column name.
         With dsKnownRecordItems.KnownItems
             .subscribeEmployees(Me, Me.employeeListView)
             .subscribeFeeCodes(Me, Me.feeCodeListView)
@@ -249,20 +249,20 @@ Public Class BillCodeManager
             ' indexes are in ascending order.
             Dim largestIndex As Integer = .Item(.Count - 1)
 
-            Dim [module] As String = CType(listViewToStrings.Item(lv), String)
+            Dim columnName As String = CType(listViewToColumnName.Item(lv), String)
 
             Dim i As Integer
             ' Removes from the highest index down, so that each removal does not shift the indexes
             ' still waiting to be removed.
             For i = .Count - 1 To 0 Step -1
-                dsKnownRecordItems.KnownItems.removeItem([module], .Item(i))
+                dsKnownRecordItems.KnownItems.removeItem(columnName, .Item(i))
             Next
 
             ' Select a new row
             ' Either the one with the same index as the largest index deleted
             ' or the one before it if the list is shorter now
             Dim indexToSelect As Integer = largestIndex - numberSelected + 1
-            Dim numItems As Integer = dsKnownRecordItems.KnownItems.itemCount([module])
+            Dim numItems As Integer = dsKnownRecordItems.KnownItems.itemCount(columnName)
             If (indexToSelect < numItems) And (indexToSelect >= 0) Then
                 selectRow(lv, indexToSelect)
             ElseIf numItems > 0 Then
@@ -295,10 +295,10 @@ Public Class BillCodeManager
         ' label are ignored.
         If e.Label <> Nothing Then
             Dim newLabel As String = e.Label
-            Dim [module] As String = CType(listViewToStrings.Item(sender), String)
+            Dim columnName As String = CType(listViewToColumnName.Item(sender), String)
             ' e.Item is a row index used directly as the store index. The shared record item is
             ' changed in place, so every timesheet entry that uses it shows the new code.
-            dsKnownRecordItems.KnownItems.replaceItem([module], e.Item, newLabel)
+            dsKnownRecordItems.KnownItems.replaceItem(columnName, e.Item, newLabel)
 
             ' We want to hard refresh the timesheet data grid, so lets force that here
             Timesheet.timesheetWindow.hardRefreshTimeSheetDataGrid()
@@ -364,7 +364,7 @@ Public Class BillCodeManager
     End Sub
 
     ''' <summary>
-    ''' These strings must match the module names mapped in Load.
+    ''' These strings must match the column names mapped in Load.
     ''' </summary>
     Private Sub addNewCodesButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles addNewJobNumbersButton.Click, addNewFeeCodesButton.Click, addNewEmployeesButton.Click
         Dim dataTypeString As String

@@ -419,7 +419,7 @@ Public Class Timesheet
 
     Public Sub rebuildTimerMenu()
         Dim tab As Char = CType(vbTab, Char)
-        Dim tca As dsTimerArray = dsTimerArray.TimerArray
+        Dim timers As dsTimerArray = dsTimerArray.TimerArray
         Dim thisMenu As Menu = Me.preTimersSeparatorMenuItem.Parent
         Dim stopwatch As dsTimerWindow = dsTimerWindow.stopwatchWindow
         Dim otherMenu As ContextMenu = stopwatch.ContextMenu
@@ -430,58 +430,58 @@ Public Class Timesheet
             thatSepIndex = otherMenu.MenuItems.IndexOf(stopwatch.preTimersSeparatorMenuItem)
         End If
 
-        Dim count As Integer = tca.length
-        Dim count_range As Integer
+        Dim count As Integer = timers.length
+        Dim timerNumber As Integer
         ' Timer n (1-based) sits at the separator's index plus n in both menus. Existing items are
         ' reused and missing ones are appended.
-        For count_range = 1 To count
-            Dim sw As dsTimer = tca.timerFromIndex(count_range)
-            Dim str As String = sw.title
-            If sw.running Then
-                str = str & " (running)"
+        For timerNumber = 1 To count
+            Dim timer As dsTimer = timers.timerFromIndex(timerNumber)
+            Dim title As String = timer.title
+            If timer.running Then
+                title = title & " (running)"
             End If
-            If thisMenu.MenuItems.Count > thisSepIndex + count_range Then
-                ' Items 1 to 9 carry the Ctrl suffix added below, so they never equal str and are
+            If thisMenu.MenuItems.Count > thisSepIndex + timerNumber Then
+                ' Items 1 to 9 carry the Ctrl suffix added below, so they never equal title and are
                 ' rewritten on every pass. This keeps the suffix from being appended twice.
-                If Not thisMenu.MenuItems(thisSepIndex + count_range).Text.Equals(str) Then
-                    thisMenu.MenuItems(thisSepIndex + count_range).Text = str
+                If Not thisMenu.MenuItems(thisSepIndex + timerNumber).Text.Equals(title) Then
+                    thisMenu.MenuItems(thisSepIndex + timerNumber).Text = title
                 End If
                 ' A reused item already has the handler; it is removed first so it runs once.
-                RemoveHandler thisMenu.MenuItems(thisSepIndex + count_range).Click, AddressOf Me.timerMenuItemClicked
-                AddHandler thisMenu.MenuItems(thisSepIndex + count_range).Click, AddressOf Me.timerMenuItemClicked
+                RemoveHandler thisMenu.MenuItems(thisSepIndex + timerNumber).Click, AddressOf Me.timerMenuItemClicked
+                AddHandler thisMenu.MenuItems(thisSepIndex + timerNumber).Click, AddressOf Me.timerMenuItemClicked
             Else
-                thisMenu.MenuItems.Add(str)
-                AddHandler thisMenu.MenuItems(thisSepIndex + count_range).Click, AddressOf Me.timerMenuItemClicked
+                thisMenu.MenuItems.Add(title)
+                AddHandler thisMenu.MenuItems(thisSepIndex + timerNumber).Click, AddressOf Me.timerMenuItemClicked
             End If
             ' Only timers 1 to 9 get shortcuts. Shortcut values match Keys combinations, so for
             ' timer 3, Keys.Control + Keys.D0 + 3 is Ctrl+3. ShowShortcut is off, and the label is
             ' appended to the text after a tab instead.
-            If count_range < 10 Then
-                thisMenu.MenuItems(thisSepIndex + count_range).Shortcut = _
-                    CType(Keys.Control + Keys.D0 + count_range, Shortcut)
-                thisMenu.MenuItems(thisSepIndex + count_range).ShowShortcut = False
-                thisMenu.MenuItems(thisSepIndex + count_range).Text &= tab & "Ctrl+" & count_range.ToString
+            If timerNumber < 10 Then
+                thisMenu.MenuItems(thisSepIndex + timerNumber).Shortcut = _
+                    CType(Keys.Control + Keys.D0 + timerNumber, Shortcut)
+                thisMenu.MenuItems(thisSepIndex + timerNumber).ShowShortcut = False
+                thisMenu.MenuItems(thisSepIndex + timerNumber).Text &= tab & "Ctrl+" & timerNumber.ToString
             End If
-            thisMenu.MenuItems(thisSepIndex + count_range).Enabled = True
+            thisMenu.MenuItems(thisSepIndex + timerNumber).Enabled = True
 
             If otherMenu IsNot Nothing Then
-                If otherMenu.MenuItems.Count > thatSepIndex + count_range Then
-                    If Not otherMenu.MenuItems(thatSepIndex + count_range).Text.Equals(str) Then
-                        otherMenu.MenuItems(thatSepIndex + count_range).Text = str
+                If otherMenu.MenuItems.Count > thatSepIndex + timerNumber Then
+                    If Not otherMenu.MenuItems(thatSepIndex + timerNumber).Text.Equals(title) Then
+                        otherMenu.MenuItems(thatSepIndex + timerNumber).Text = title
                     End If
-                    RemoveHandler otherMenu.MenuItems(thatSepIndex + count_range).Click, AddressOf stopwatch.timerMenuItemClicked
-                    AddHandler otherMenu.MenuItems(thatSepIndex + count_range).Click, AddressOf stopwatch.timerMenuItemClicked
+                    RemoveHandler otherMenu.MenuItems(thatSepIndex + timerNumber).Click, AddressOf stopwatch.timerMenuItemClicked
+                    AddHandler otherMenu.MenuItems(thatSepIndex + timerNumber).Click, AddressOf stopwatch.timerMenuItemClicked
                 Else
-                    otherMenu.MenuItems.Add(str)
-                    AddHandler otherMenu.MenuItems(thatSepIndex + count_range).Click, AddressOf stopwatch.timerMenuItemClicked
+                    otherMenu.MenuItems.Add(title)
+                    AddHandler otherMenu.MenuItems(thatSepIndex + timerNumber).Click, AddressOf stopwatch.timerMenuItemClicked
                 End If
-                If count_range < 10 Then
-                    otherMenu.MenuItems(thatSepIndex + count_range).Shortcut = _
-                        CType(Keys.Control + Keys.D0 + count_range, Shortcut)
-                    otherMenu.MenuItems(thatSepIndex + count_range).ShowShortcut = False
-                    otherMenu.MenuItems(thatSepIndex + count_range).Text &= tab & "Ctrl+" & count_range.ToString
+                If timerNumber < 10 Then
+                    otherMenu.MenuItems(thatSepIndex + timerNumber).Shortcut = _
+                        CType(Keys.Control + Keys.D0 + timerNumber, Shortcut)
+                    otherMenu.MenuItems(thatSepIndex + timerNumber).ShowShortcut = False
+                    otherMenu.MenuItems(thatSepIndex + timerNumber).Text &= tab & "Ctrl+" & timerNumber.ToString
                 End If
-                otherMenu.MenuItems(thatSepIndex + count_range).Enabled = True
+                otherMenu.MenuItems(thatSepIndex + timerNumber).Enabled = True
             End If
         Next
         Dim i As Integer
@@ -522,7 +522,7 @@ Public Class Timesheet
         showStopWatch()
     End Sub
 
-    Private Sub MenuItem6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitMenuItem.Click
+    Private Sub ExitMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitMenuItem.Click
         Application.Exit()
     End Sub
 
@@ -610,14 +610,14 @@ Public Class Timesheet
 
     Private Sub selection_did_change(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TimeSheetDataGrid.Click
         Dim pt As Point = TimeSheetDataGrid.PointToClient(Cursor.Position)
-        Dim tsIndex As DataGridView.HitTestInfo
-        tsIndex = TimeSheetDataGrid.HitTest(pt.X, pt.Y)
+        Dim hit As DataGridView.HitTestInfo
+        hit = TimeSheetDataGrid.HitTest(pt.X, pt.Y)
         ' Not applies to the first comparison only, so this is true for a click on a column header
         ' (column set, row -1). Clicking the header of the column already sorted on turns sorting
         ' off.
-        If (Not tsIndex.ColumnIndex = -1 And tsIndex.RowIndex = -1) Then
+        If (Not hit.ColumnIndex = -1 And hit.RowIndex = -1) Then
             Dim fieldName As String
-            fieldName = dsRecord.fieldNameFromVBFieldName(TimeSheetDataGrid.Columns(tsIndex.ColumnIndex).DataPropertyName)
+            fieldName = dsRecord.fieldNameFromVBFieldName(TimeSheetDataGrid.Columns(hit.ColumnIndex).DataPropertyName)
             If dsTimeSheet.sharedTimeSheet.sortBy.Equals(fieldName) Then
                 fieldName = "off"
             End If
@@ -625,11 +625,11 @@ Public Class Timesheet
         End If
         ' Under Mono a bound grid selects only the row it moves to before Ctrl toggles it, so the
         ' selection from before the press is put back with the clicked row toggled.
-        If (Control.ModifierKeys And Keys.Control) = Keys.Control And tsIndex.RowIndex >= 0 Then
-            If rowsSelectedBeforeClick.Contains(tsIndex.RowIndex) Then
-                rowsSelectedBeforeClick.Remove(tsIndex.RowIndex)
+        If (Control.ModifierKeys And Keys.Control) = Keys.Control And hit.RowIndex >= 0 Then
+            If rowsSelectedBeforeClick.Contains(hit.RowIndex) Then
+                rowsSelectedBeforeClick.Remove(hit.RowIndex)
             Else
-                rowsSelectedBeforeClick.Add(tsIndex.RowIndex)
+                rowsSelectedBeforeClick.Add(hit.RowIndex)
             End If
             selectRows(arrayListOfIntegersToArrayOfIntegers(rowsSelectedBeforeClick))
         End If
@@ -651,13 +651,13 @@ Public Class Timesheet
             Dim col As Integer = TimeSheetDataGrid.CurrentCell.ColumnIndex
             ' The record under the cursor is captured before the resort so the cursor can follow
             ' it to its new index.
-            Dim dsr As dsRecord = Nothing
+            Dim currentRecord As dsRecord = Nothing
             If row >= 0 And row < TimeSheetDataGrid.RowCount Then
-                dsr = dsTimeSheet.sharedTimeSheet.Item(row)
+                currentRecord = dsTimeSheet.sharedTimeSheet.Item(row)
             End If
             dsTimeSheet.sharedTimeSheet.resortBecauseSortByColumnEdited()
-            If dsr IsNot Nothing Then
-                row = dsTimeSheet.sharedTimeSheet.IndexOf(dsr)
+            If currentRecord IsNot Nothing Then
+                row = dsTimeSheet.sharedTimeSheet.IndexOf(currentRecord)
                 ' If the current column is out of range, the whole row is selected instead.
                 If col < 0 Or col >= TimeSheetDataGrid.ColumnCount Then
                     selectRow(row, False)
@@ -680,38 +680,38 @@ Public Class Timesheet
 
     Private Sub deleteSelection(ByVal sender As System.Object, ByVal e As System.EventArgs) _
         Handles deleteRecordMenuItem.Click, deleteEntryButton.Click
-        Dim select_list As System.Collections.ArrayList 'of int
-        select_list = rowsSelected()
+        Dim selection As System.Collections.ArrayList 'of int
+        selection = rowsSelected()
         Dim tsui As IdsTimeSheetUI = dsTSUIdotNet.sharedTSUI
-        Dim dgds As dsTimeSheet = dsTimeSheet.sharedTimeSheet
+        Dim sheet As dsTimeSheet = dsTimeSheet.sharedTimeSheet
 
-        ' RefreshTimeSheet disables both delete triggers when no row is selected, so select_list
+        ' RefreshTimeSheet disables both delete triggers when no row is selected, so selection
         ' is expected to hold at least one index.
-        If Not IsNothing(select_list) Then
+        If Not IsNothing(selection) Then
             ' Works out the row to select after deleting, using the ascending order from
             ' rowsSelected. Deleting rows 3, 4 and 5 of 10 gives 5 - 3 + 1 = 3, the row that
             ' slides up into the gap. Deleting rows 7, 8 and 9 of 10 gives 7, which is not below
             ' 10 - 3, so it becomes 10 - 3 - 1 = 6, the last row left.
-            Dim index As Integer = CType(select_list.Item(select_list.Count - 1), Integer) - select_list.Count + 1
-            If index >= dgds.size() - select_list.Count Then
-                index = dgds.size() - select_list.Count - 1
+            Dim index As Integer = CType(selection.Item(selection.Count - 1), Integer) - selection.Count + 1
+            If index >= sheet.size() - selection.Count Then
+                index = sheet.size() - selection.Count - 1
             End If
             ' The selection command is built before any row is deselected or deleted, from the
             ' index worked out above.
             Dim firstSelect As New dsSelectionChangeCommand(tsui, index)
 
-            If Not IsNothing(select_list) Then
+            If Not IsNothing(selection) Then
                 Dim i As Integer
-                For i = 0 To select_list.Count - 1
-                    tsui.deselectRow(CType(select_list.Item(i), Integer))
+                For i = 0 To selection.Count - 1
+                    tsui.deselectRow(CType(selection.Item(i), Integer))
                 Next
 
-                dgds.deleteRows(arrayListOfIntegersToArrayOfIntegers(select_list))
+                sheet.deleteRows(arrayListOfIntegersToArrayOfIntegers(selection))
 
                 Dim edit As CompoundEdit
                 ' The cast requires deleteRows to leave a CompoundEdit as the edit to be undone.
                 ' The selection is invoked now and also tied to that edit.
-                edit = CType(dgds.undoManager.editToBeUndone(), CompoundEdit)
+                edit = CType(sheet.undoManager.editToBeUndone(), CompoundEdit)
                 firstSelect.invoke()
                 edit.tiedAction = firstSelect
                 edit.tiedActionTiming = AbstractUndoableEditWithTiedAction.ALWAYS_SECOND
@@ -910,7 +910,7 @@ Public Class Timesheet
     End Function
 
     Public Function rowsSelected() As System.Collections.ArrayList
-        Dim numRowsSelected As New System.Collections.ArrayList
+        Dim selection As New System.Collections.ArrayList
         Dim row As Integer
         ' Rows are visited in ascending order, so the returned list is always sorted, which
         ' deleteSelection relies on. Rows the grid does not have yet are skipped through the
@@ -918,13 +918,13 @@ Public Class Timesheet
         For row = 0 To CType((TimeSheetDataGrid.DataSource), dsTableDataSource).Count - 1
             Try
                 If TimeSheetDataGrid.SelectedRows.Contains(TimeSheetDataGrid.Rows(row)) Then
-                    numRowsSelected.Add(row)
+                    selection.Add(row)
                 End If
             Catch e As ArgumentOutOfRangeException
                 Console.WriteLine("rowsSelected: caught ArgumentOutOfRangeException")
             End Try
         Next
-        Return numRowsSelected
+        Return selection
     End Function
 
     'The semantics of the method are "the currently active cell"
@@ -1015,13 +1015,13 @@ Public Class Timesheet
 
 #Region "Other Menu and button options"
     Private Sub AboutStopWatchMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AboutStopWatchMenuItem.Click
-        Dim aw As New dsAboutWindow
-        aw.ShowDialog(Me)
+        Dim aboutWindow As New dsAboutWindow
+        aboutWindow.ShowDialog(Me)
     End Sub
 
     Private Sub PreferencesMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PreferencesMenuItem.Click
-        Dim dsuiPref As New dsPreferencesView
-        dsuiPref.ShowDialog(Me)
+        Dim preferencesView As New dsPreferencesView
+        preferencesView.ShowDialog(Me)
     End Sub
 
     Private Sub sortByMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles sortByDateMenuItem.Click, _

@@ -281,7 +281,7 @@ Public Class dsTimerWindow
             englishToolTip.SetToolTip(cntrl, buttonsToToolTips(cntrl))
         Next
 
-        Dim buttonNames As String
+        Dim buttonName As String
         Dim imageName As String
 
         Dim buttons() As PictureBox = {clearButton, _
@@ -294,11 +294,11 @@ Public Class dsTimerWindow
                                             timeSheetButton}
         Dim bttn As PictureBox
         For Each bttn In buttons
-            buttonNames = buttonsToNames(bttn)
-            namesToImages.Add(buttonNames, _
-                dsFileUtil.imageFromResourceName(buttonNames & ".tif"))
-            namesToDownImages.Add(buttonNames, _
-                dsFileUtil.imageFromResourceName(buttonNames & "_down.tif"))
+            buttonName = buttonsToNames(bttn)
+            namesToImages.Add(buttonName, _
+                dsFileUtil.imageFromResourceName(buttonName & ".tif"))
+            namesToDownImages.Add(buttonName, _
+                dsFileUtil.imageFromResourceName(buttonName & "_down.tif"))
             'Assign the normal image to the buttons
             bttn.BackgroundImage = namesToImages(buttonsToNames(bttn))
         Next
@@ -493,7 +493,7 @@ Public Class dsTimerWindow
     End Sub
 
     ''' <summary>
-    ''' Simulates the button_mm_eb MouseDown event. Used to give the illusion of a button
+    ''' Simulates the button's MouseDown event. Used to give the illusion of a button
     ''' being held while the mouse is over it and the left mouse button is down
     ''' </summary>
     Private Sub button_mouse_move(ByVal sender As Object, _
@@ -666,11 +666,11 @@ Public Class dsTimerWindow
         Dim numListItems As Integer = timerList.Items.Count
         Dim index As Integer
 
-        Dim indicesOfObjectsToRemove As New ArrayList
+        Dim itemsToRemove As New ArrayList
         'List containing int indexes in the array of timer controllers. Any int in the
         'array not included is considered a new timer in the array that has not been
         'added to the list
-        Dim indicesOfObjectsToAdd As New ArrayList
+        Dim displayedIndices As New ArrayList
 
         'Iterate on the last index in the listview is 1 index less than the
         'count property of the same listview
@@ -682,20 +682,20 @@ Public Class dsTimerWindow
 
             'If the controller is not in the array, mark its row for removal
             If arrayIndex = -1 Then
-                indicesOfObjectsToRemove.Add(timerList.Items(index))
+                itemsToRemove.Add(timerList.Items(index))
             Else
-                indicesOfObjectsToAdd.Add(arrayIndex)
+                displayedIndices.Add(arrayIndex)
             End If
 
         Next
 
 
         'Insert items for any timer that is not currently displayed
-        Dim tca As dsTimerArray = dsTimerArray.TimerArray
-        For index = 0 To tca.length - 1
-            If Not indicesOfObjectsToAdd.Contains(index) Then
+        Dim timers As dsTimerArray = dsTimerArray.TimerArray
+        For index = 0 To timers.length - 1
+            If Not displayedIndices.Contains(index) Then
                 Dim listItem As New ListViewItem
-                Dim timer As dsTimer = tca.getTimerController(index).timer
+                Dim timer As dsTimer = timers.getTimerController(index).timer
                 listItem.Tag = timer.timerController
                 timerList.Items.Insert(index, listItem)
             End If
@@ -706,7 +706,7 @@ Public Class dsTimerWindow
         Dim item As ListViewItem
         ' Walks a copy: under Mono, removing from the list being walked skips the next row.
         For Each item In New ArrayList(timerList.Items)
-            If indicesOfObjectsToRemove.Contains(item) Then
+            If itemsToRemove.Contains(item) Then
                 'remove that item from the list completely
                 timerList.Items.Remove(item)
             Else
@@ -747,10 +747,10 @@ Public Class dsTimerWindow
     End Sub
 
     Public Sub showTimeSheet()
-        Dim timesheetWinow As Timesheet = Timesheet.timesheetWindow
-        timesheetWinow.Show()
-        If timesheetWinow.WindowState = FormWindowState.Minimized Then timesheetWinow.WindowState = FormWindowState.Normal
-        timesheetWinow.Activate()
+        Dim sheetWindow As Timesheet = Timesheet.timesheetWindow
+        sheetWindow.Show()
+        If sheetWindow.WindowState = FormWindowState.Minimized Then sheetWindow.WindowState = FormWindowState.Normal
+        sheetWindow.Activate()
     End Sub
 
     ''' <summary>
