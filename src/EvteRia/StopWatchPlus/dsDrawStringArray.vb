@@ -25,9 +25,9 @@ Public Class dsDrawStringArray
         Dim numRows As Integer = strings.GetLength(1)
 
         'find the minimum cell height to accomodate the font
-        Dim tempText As String = "The quick brown fox"
+        Dim sampleText As String = "The quick brown fox"
         ' One line of this sample text in fnt is the smallest allowed row height.
-        Dim minCellHeight As Single = dsDotNetPrintUtility.cellSizeForBounds(5000, 0, tempText, fnt, grfx)
+        Dim minCellHeight As Single = dsDotNetPrintUtility.cellSizeForBounds(5000, 0, sampleText, fnt, grfx)
 
 
         'create a drawString  for each string
@@ -47,9 +47,9 @@ Public Class dsDrawStringArray
             cellBounds.Width = minColumnWidths(column)
             cellBounds.Height = minRowHeight
             For row As Integer = 0 To numRows - 1
-                Dim myString As New dsDrawString(cellBounds, fnt, False, StringAlignment.Near, StringAlignment.Near, 0)
-                myString.stringToDraw = strings(column, row)
-                drawStrings(column, row) = myString
+                Dim cell As New dsDrawString(cellBounds, fnt, False, StringAlignment.Near, StringAlignment.Near, 0)
+                cell.stringToDraw = strings(column, row)
+                drawStrings(column, row) = cell
             Next
         Next
         _strings = drawStrings
@@ -161,14 +161,14 @@ Public Class dsDrawStringArray
         For col = 0 To numColumns - 1
             Dim topMargin As Single = _topMargin
             For row = 0 To numRows - 1
-                Dim litem As dsDrawString = _strings(col, row)
+                Dim cell As dsDrawString = _strings(col, row)
                 If Not col = 0 Then
-                    litem.Y = _strings(0, row).Y
+                    cell.Y = _strings(0, row).Y
                 Else
                     ' A row that would pass the bottom margin starts a new page, and the row
                     ' before it ends the previous page. If row 0 alone does not fit, -1 is
                     ' recorded.
-                    If topMargin + litem.Height + _cellPadding + _bottomMargin > _pageSize.Height Then
+                    If topMargin + cell.Height + _cellPadding + _bottomMargin > _pageSize.Height Then
                         _lastRowOnPage.Add(row - 1)
                         topMargin = _topMargin
                     End If
@@ -176,10 +176,10 @@ Public Class dsDrawStringArray
                     If row = numRows - 1 Then
                         _lastRowOnPage.Add(row)
                     End If
-                    litem.Y = topMargin
-                    topMargin += litem.Height + _cellPadding
+                    cell.Y = topMargin
+                    topMargin += cell.Height + _cellPadding
                 End If
-                litem.X = leftMargin
+                cell.X = leftMargin
             Next
             ' e.g. a left margin of 20, widths 100 and 150 and padding 5 put the columns at X 20,
             ' 125 and 280.

@@ -78,11 +78,11 @@ Public Class dsPageFooterView
     Private Sub _straightLineInit()
         'intialize the straight line part of the footer
         'get the vertical distance from the model
-        Dim verticalLineY As Single = Me.entryCountRect.Top - Me.hrDistanceFromTextFields - 3
-        _straightLine.AddLine(New PointF(frame.Left, verticalLineY), New PointF(frame.Left + frame.Width, verticalLineY))
+        Dim ruleY As Single = Me.entryCountRect.Top - Me.hrDistanceFromTextFields - 3
+        _straightLine.AddLine(New PointF(frame.Left, ruleY), New PointF(frame.Left + frame.Width, ruleY))
         ' Closing each figure keeps the two lines separate instead of joined.
         _straightLine.CloseFigure()
-        _straightLine.AddLine(New PointF(frame.Left, verticalLineY + 3), New PointF(frame.Left + frame.Width, verticalLineY + 3))
+        _straightLine.AddLine(New PointF(frame.Left, ruleY + 3), New PointF(frame.Left + frame.Width, ruleY + 3))
         _straightLine.CloseFigure()
     End Sub
 

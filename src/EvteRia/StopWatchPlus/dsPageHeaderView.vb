@@ -129,12 +129,12 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
             _straightLine.CloseFigure()
         End Sub
         Public Sub setFrameOrigin(ByVal origin As PointF)
-            Dim flatOrigin As New PointF(Me.frame.Left, Me.frame.Top)
+            Dim frameOrigin As New PointF(Me.frame.Left, Me.frame.Top)
 
             ' Set on the base, since this class's setter would rebuild the rules before the move.
             MyBase.frame = New RectangleF(origin.X, origin.Y, MyBase.frame.Width, MyBase.frame.Height)
 
-            _straightLineTranslate(origin.X - flatOrigin.X, origin.Y - flatOrigin.Y)
+            _straightLineTranslate(origin.X - frameOrigin.X, origin.Y - frameOrigin.Y)
         End Sub
 
         Private Sub _straightLineTranslate(ByVal deltaX As Single, ByVal deltaY As Single)

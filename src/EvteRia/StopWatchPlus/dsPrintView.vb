@@ -34,19 +34,19 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
             footer = New dsPageFooterView(measureRect, fnt, grfx)
             header = New dsPageHeaderView(measureRect, fnt, grfx)
 
-            Dim leftGutter As Single = 10.0F
+            Dim minRowHeight As Single = 10.0F
             Dim cellPadding As Single = 3.0F
             Dim minColumnWidths(5) As Single
             header.getColumnWidths(minColumnWidths)
 
-            Dim bottomRept As Single = footer.drawnSize().Height + (pageSize.Height - hardBounds.Top - hardBounds.Height)
-            Dim topRept As Single = header.drawnSize().Height + hardBounds.Top
+            Dim footerSpace As Single = footer.drawnSize().Height + (pageSize.Height - hardBounds.Top - hardBounds.Height)
+            Dim headerSpace As Single = header.drawnSize().Height + hardBounds.Top
 
             Dim cellPadTop As Single = 3.0F
 
             Dim cellPadBottom As Single = 5.0F
 
-            dsa = New dsDrawStringArray(strings, hardBounds.Size, minColumnWidths, leftGutter, cellPadding, fnt, topRept + cellPadTop, footer.gutter, bottomRept + cellPadBottom, grfx)
+            dsa = New dsDrawStringArray(strings, hardBounds.Size, minColumnWidths, minRowHeight, cellPadding, fnt, headerSpace + cellPadTop, footer.gutter, footerSpace + cellPadBottom, grfx)
             dsa.prepareToDraw(grfx)
             header.setTimestamp()
             header.titleString = "Time Sheet Report:"

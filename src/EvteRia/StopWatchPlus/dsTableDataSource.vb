@@ -49,23 +49,23 @@ Public Class dsTableDataSource
    Public Function GetEnumerator() As System.Collections.IEnumerator Implements System.Collections.IEnumerable.GetEnumerator
       ' Enumerates a snapshot of adapters, so rows changed after this call are not seen.
       Dim base As IEnumerator = table.GetEnumerator
-      Dim l As New ArrayList
+      Dim adapters As New ArrayList
       While base.MoveNext
-         l.Add(New dsRecordStringAdapter(CType(base.Current, dsRecord)))
+         adapters.Add(New dsRecordStringAdapter(CType(base.Current, dsRecord)))
       End While
-      Return (l.GetEnumerator)
+      Return (adapters.GetEnumerator)
    End Function
 #End Region
 
 #Region " ICollection "
    Public Sub CopyTo(ByVal array As System.Array, ByVal index As Integer) Implements System.Collections.ICollection.CopyTo
       Dim base As Array = New dsRecord(table.size() - 1) {}
-      Dim l As New ArrayList
+      Dim adapters As New ArrayList
       table.CopyTo(base, 0)
       For Each record As dsRecord In base
-         l.Add(New dsRecordStringAdapter(record))
+         adapters.Add(New dsRecordStringAdapter(record))
       Next
-      l.CopyTo(array, index)
+      adapters.CopyTo(array, index)
    End Sub
 
    ReadOnly Property IsSynchronized() As Boolean Implements System.Collections.ICollection.IsSynchronized
@@ -220,11 +220,11 @@ Public Class dsTableDataSource
    Public Sub RemoveRows(ByVal rows As ArrayList)
       Dim i As Integer = 0
       ' Each entry of rows must convert to an Integer row index.
-      Dim rowsTmp(rows.Count - 1) As Integer
+      Dim rowIndices(rows.Count - 1) As Integer
       For i = 0 To rows.Count - 1
-         rowsTmp(i) = CInt(rows.Item(i))
+         rowIndices(i) = CInt(rows.Item(i))
       Next
-      table.deleteRows(rowsTmp)
+      table.deleteRows(rowIndices)
       RemoveAt(-1)
    End Sub
 

@@ -63,11 +63,11 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
                             minutes = Integer.Parse(data.Substring(hrIndex + 1, lastC - hrIndex - 1))
                             seconds = Integer.Parse(data.Substring(lastC + 1, data.Length - lastC - 1))
                         End If
-                    Catch exp1 As ArgumentNullException
+                    Catch ex As ArgumentNullException
                         shouldCleanUp = True
-                    Catch exp2 As FormatException
+                    Catch ex As FormatException
                         shouldCleanUp = True
-                    Catch exp3 As OverflowException
+                    Catch ex As OverflowException
                         shouldCleanUp = True
                     End Try
 
@@ -79,11 +79,11 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
                         hours = CInt(Int(f))
                         minutes = CInt(Int(((f - hours) * 60)))
                         seconds = CInt(Int(((((f - hours) * 60) - minutes) * 60)))
-                    Catch exp1 As ArgumentNullException
+                    Catch ex As ArgumentNullException
                         shouldCleanUp = True
-                    Catch exp2 As FormatException
+                    Catch ex As FormatException
                         shouldCleanUp = True
-                    Catch exp3 As OverflowException
+                    Catch ex As OverflowException
                         shouldCleanUp = True
                     End Try
                 End If
