@@ -86,13 +86,13 @@ Public Class dsTimerDrawer
 
     Private Sub dsTimerDrawer_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        Me.Width = 222
+        Me.Width = _totalWidth
         ' RotateFlip changes a bitmap in place, so each mirrored image is flipped on a copy and
         ' the designer image stays as it is.
-        Dim tmp As New Bitmap(sidebar.Image)
+        Dim flippedSidebar As New Bitmap(sidebar.Image)
 
-        tmp.RotateFlip(RotateFlipType.RotateNoneFlipX)
-        leftSidebar.Image = tmp
+        flippedSidebar.RotateFlip(RotateFlipType.RotateNoneFlipX)
+        leftSidebar.Image = flippedSidebar
 
         ' Both orientations are built once, so prepareBorderImages only swaps references. All four
         ' bitmaps are disposed in Dispose.
@@ -182,7 +182,6 @@ Public Class dsTimerDrawer
     ''' - 4 = 366.
     ''' </summary>
     Public Sub refreshLocationRelativeToParent(Optional ByVal shouldRedraw As Boolean = True)
-        Dim p As Form = _parentForm
         If _hidden Then
             Left = leftWithRightSidesAligned()
 
@@ -193,10 +192,9 @@ Public Class dsTimerDrawer
             Else
                 Me.Left = leftOpenRight()
             End If
-            Me.Top = p.Top + _titleBarHeight
-            Me.Height = p.Height - _titleBarHeight - 2 * _edgeWidth
+            Me.Top = _parentForm.Top + _titleBarHeight
+            Me.Height = _parentForm.Height - _titleBarHeight - 2 * _edgeWidth
         End If
-        p = Nothing
 
         If shouldRedraw Then
             Refresh()
@@ -245,15 +243,13 @@ Public Class dsTimerDrawer
     ''' </summary>
     Public Sub openDrawer()
         If _state = NOT_OPEN Then
-            Dim t As Long = dsDateTimeConversion.currentTimeMillis()
             Visible = True
             Refresh()
             ' The parent is raised so the drawer appears from behind it.
             _parentForm.BringToFront()
-            Dim p As Form = _parentForm
 
-            Me.Top = p.Top + _titleBarHeight
-            Me.Height = p.Height - _titleBarHeight - 2 * _edgeWidth
+            Me.Top = _parentForm.Top + _titleBarHeight
+            Me.Height = _parentForm.Height - _titleBarHeight - 2 * _edgeWidth
 
             If _xOffset <= 0 Then
                 _xOffset = Me.Width - _edgeBuffer
@@ -269,8 +265,6 @@ Public Class dsTimerDrawer
                 animateSlideMovement(leftWithRightSidesAligned(), leftOpenLeft(), _timeToOpen)
                 _state = LEFT_OPEN
             End If
-            p = Nothing
-            Dim t2 As Long = dsDateTimeConversion.currentTimeMillis()
             _hidden = False
         End If
     End Sub
@@ -291,17 +285,14 @@ Public Class dsTimerDrawer
                 _xOffset = Me.Width - _edgeBuffer
             End If
 
-            Dim p As Form = _parentForm
-
-            Me.Top = p.Top + _titleBarHeight
-            Me.Height = p.Height - _titleBarHeight - 2 * _edgeWidth
+            Me.Top = _parentForm.Top + _titleBarHeight
+            Me.Height = _parentForm.Height - _titleBarHeight - 2 * _edgeWidth
 
             If _state = RIGHT_OPEN Then
                 animateSlideMovement(leftOpenRight(), leftWithRightSidesAligned(), _timeToOpen)
             Else
                 animateSlideMovement(leftOpenLeft(), leftWithRightSidesAligned(), _timeToOpen)
             End If
-            p = Nothing
             Visible = False
             _state = NOT_OPEN
             _hidden = True
@@ -314,7 +305,6 @@ Public Class dsTimerDrawer
     ''' distance.
     ''' </summary>
     Private Sub animateSlideMovement(ByVal startX As Integer, ByVal endX As Integer, ByVal timeMillis As Integer)
-        Dim dX As Integer = endX - startX
         Dim timestart As Long = dsDateTimeConversion.currentTimeMillis()
         Me.Left = startX
 

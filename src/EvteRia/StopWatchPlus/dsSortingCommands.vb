@@ -20,7 +20,6 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
         Public Sub New(ByVal tsui As IdsTimeSheetUI)
             MyBase.New()
             Me.tsui = tsui
-            Me.newSelection = newSelection
             oldSelection = tsui.selectedRows
         End Sub
 

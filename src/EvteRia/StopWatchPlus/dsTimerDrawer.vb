@@ -319,8 +319,6 @@ Public Class dsTimerDrawer
     End Sub
 
     Private Sub animateSlideMovement(ByVal startX As Integer, ByVal endX As Integer, ByVal timeMillis As Integer)
-        Dim delta As Integer = endX - startX
-
         'Set the starting time'
         Dim startTime As Long = dsDateTimeConversion.currentTimeMillis()
 
