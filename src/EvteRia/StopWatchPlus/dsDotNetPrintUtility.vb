@@ -25,8 +25,8 @@ Public Class dsDotNetPrintUtility
         Dim OffsetYPixels As Single = Convert.ToSingle(GetDeviceCaps(hDC, PHYSICALOFFSETY))
         ' These are pixel counts of the device area; divided by the size in inches below they give
         ' pixels per inch.
-        Dim PixelsPerInchX As Single = Convert.ToSingle(GetDeviceCaps(hDC, HORZRES))
-        Dim PixelsPerInchY As Single = Convert.ToSingle(GetDeviceCaps(hDC, VERTRES))
+        Dim WidthInPixels As Single = Convert.ToSingle(GetDeviceCaps(hDC, HORZRES))
+        Dim HeightInPixels As Single = Convert.ToSingle(GetDeviceCaps(hDC, VERTRES))
         Dim PhysicalWidthInInch As Single = Convert.ToSingle(GetDeviceCaps(hDC, HORZSIZE)) / 25.4F
         Dim PhysicalHeightInInch As Single = Convert.ToSingle(GetDeviceCaps(hDC, VERTSIZE)) / 25.4F
 
@@ -35,20 +35,20 @@ Public Class dsDotNetPrintUtility
         Dim ScalingFactorY As Single
         ' e.g. 4800 pixels over 8 inches gives 600 pixels per inch. A zero physical size gives
         ' Infinity rather than an exception.
-        ScalingFactorX = PixelsPerInchX / PhysicalWidthInInch
-        ScalingFactorY = PixelsPerInchY / PhysicalHeightInInch
+        ScalingFactorX = WidthInPixels / PhysicalWidthInInch
+        ScalingFactorY = HeightInPixels / PhysicalHeightInInch
         Dim HardMarginX As Single    ' Left margin in 100ths of an inch
         Dim HardMarginY As Single     ' Top margin in 100ths of an inch
-        Dim HardMarginYMM As Single
-        Dim HardMarginXMM As Single
+        Dim PhysicalHeight As Single
+        Dim PhysicalWidth As Single
         'calculate hard margin in 100ths of an inch
         HardMarginX = OffsetXPixels / ScalingFactorX * 100
         HardMarginY = OffsetYPixels / ScalingFactorY * 100
         ' Width and height are the physical size in hundredths of an inch; e.g. 203 mm is about
         ' 7.99 inches, giving about 799.
-        HardMarginYMM = PhysicalHeightInInch * 100
-        HardMarginXMM = PhysicalWidthInInch * 100
-        Return New RectangleF(HardMarginX, HardMarginY, HardMarginXMM, HardMarginYMM)
+        PhysicalHeight = PhysicalHeightInInch * 100
+        PhysicalWidth = PhysicalWidthInInch * 100
+        Return New RectangleF(HardMarginX, HardMarginY, PhysicalWidth, PhysicalHeight)
     End Function
 
     ''' <summary>
