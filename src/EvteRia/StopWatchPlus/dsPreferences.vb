@@ -248,9 +248,9 @@ Public Class dsPreferences
             timeSheetFilePath = path
         End If
 
-        Dim KRI As dsXMLEntity = ent.getChild("dsKnownRecordItems")
-        If KRI Is Nothing = False Then
-            dsKnownRecordItems.KnownItems.initWithXML(KRI)
+        Dim knownItemsXML As dsXMLEntity = ent.getChild("dsKnownRecordItems")
+        If knownItemsXML Is Nothing = False Then
+            dsKnownRecordItems.KnownItems.initWithXML(knownItemsXML)
         End If
 		Dim defaultRecord As dsXMLEntity = ent.getChild("record")
 		If defaultRecord IsNot Nothing Then

@@ -97,14 +97,14 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
             End If
             resultArray.CopyTo(dataArray, 0)
 
-            Dim ksi As dsKnownRecordItems = dsKnownRecordItems.KnownItems
+            Dim knownItems As dsKnownRecordItems = dsKnownRecordItems.KnownItems
             Dim dt As New dsDate(dataArray(0), False)
             Dim tm As New dsTime(dataArray(1))
             ' Employee, job number and fee code are resolved through the shared known items
             ' instead of being constructed directly.
-            Dim em As dsEmployee = ksi.getEmployee(dataArray(2))
-            Dim jn As dsJobNumber = ksi.getJobNumber(dataArray(3))
-            Dim fe As dsFeeCode = ksi.getFeeCode(dataArray(4))
+            Dim em As dsEmployee = knownItems.getEmployee(dataArray(2))
+            Dim jn As dsJobNumber = knownItems.getJobNumber(dataArray(3))
+            Dim fe As dsFeeCode = knownItems.getFeeCode(dataArray(4))
             Dim de As New dsDescription(dataArray(5))
 
             Return New dsRecord(dt, tm, em, jn, fe, de)

@@ -249,8 +249,8 @@ Namespace StopWatchPlus.EvteRia.StopWatchPlus
 		End Function
 
 		Public Function insertNew() As dsRecord
-			Dim kri As dsKnownRecordItems = dsKnownRecordItems.KnownItems()
-			Dim rec As New dsRecord(New dsDate(Now()), New dsTime(0), kri.getEmployee(""), kri.getJobNumber(""), kri.getFeeCode(""), New dsDescription(""))
+			Dim knownItems As dsKnownRecordItems = dsKnownRecordItems.KnownItems()
+			Dim rec As New dsRecord(New dsDate(Now()), New dsTime(0), knownItems.getEmployee(""), knownItems.getJobNumber(""), knownItems.getFeeCode(""), New dsDescription(""))
 			insert(rec)
 			dirty = True
 			Return rec
